@@ -1,0 +1,73 @@
+Option Strict Off
+Imports System.Configuration
+Public Class frmReportPrint
+    Inherits System.Web.UI.Page
+
+#Region " Web Form Designer Generated Code "
+
+    'This call is required by the Web Form Designer.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+    Private Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        'CODEGEN: This method call is required by the Web Form Designer
+        'Do not modify it using the code editor.
+        InitializeComponent()
+    End Sub
+
+#End Region
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim strTit As String
+        Dim strP As String
+
+        If Session("UserID") = Nothing Then Server.Transfer("Default.aspx")
+        If Not Page.IsPostBack Then
+            DisplayGrid(CStr(Session("strSQL")))
+            '' Put user code to initialize the page here
+            strTit = Request.QueryString("Title")
+            Me.lbTitle.Text = Server.HtmlEncode(strTit)
+            Dim intC As Integer
+
+            strP = Request.QueryString("Period") 'date from
+            If strP = "NOT" Then
+                Me.LbPeriod.Text = ""
+            Else
+                Me.LbPeriod.Text = "Period: " & Server.HtmlEncode(strP)
+            End If
+
+            intC = Request.QueryString("C")
+            Me.txtTotal.Text = Request.QueryString("Tot")
+            If Len(Trim(Me.txtTotal.Text)) = 0 Then
+                Me.lbTotal.Visible = False
+            Else
+                Me.lbTotal.Visible = True
+            End If
+        End If
+
+    End Sub
+    Private Sub DisplayGrid(ByVal strSQL As String)
+
+        Dim ds As New DataSet
+        Try
+            ds = dbCmds.SelectQuery(ConfigurationManager.AppSettings("strConn"), strSQL)
+            Dim ViewUserPayment As New DataView(ds.Tables(0))
+            Me.dgReport.DataSource = ViewUserPayment
+            Me.dgReport.DataBind()
+            If ds.Tables.Count > 1 Then
+                Me.txtTotal.Text = ds.Tables(1).Rows(0)(0)
+            End If
+        Catch myEx As Exception
+            lblError.Visible = True
+            lblError.Text = myEx.Message
+        End Try
+    End Sub
+
+    Private Sub dgReport_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs)
+        dgReport.CurrentPageIndex = e.NewPageIndex
+        DisplayGrid(CStr(Session("strSQL")))
+
+    End Sub
+
+
+End Class
