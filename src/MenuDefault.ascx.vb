@@ -67,7 +67,7 @@ Public Class MenuDefault
                         Session("Owner") = item.Owner
                         Session("access") = item.Access
                         Session("UserID") = Trim(Me.UserID.Text)
-                        Session("xsdPath") = Server.MapPath("~\") + "mtc.xsd"
+                        Session("xsdPath") = Server.MapPath("~/") + "mtc.xsd"
                         Session("SubUser") = item.SubUser
 
                         If item.Access = 4 Then

@@ -27,6 +27,7 @@ Public Class UserDetails
     Public Registered As String
     Public LastModified As String
     Public SubUser As String
+    Public Details As String
 End Class
 
 Public Class dbUserAdmin

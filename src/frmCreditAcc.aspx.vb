@@ -186,7 +186,7 @@ Public Class frmCreditAcc
             Dim ud As UserDetails
             Dim uid As String
             ud = dbUserAdmin.SelectUserDetails(dlUsers.SelectedItem.Text)
-            txtUserDetails.Text = ud.Name
+            txtUserDetails.Text = ud.Details
             txtNot.Text = ud.SourceAddr
             If ud.AllowedSMS = "-1" Then
                 Me.credit = dbUserAdmin.DebitAccount(ud.Owner, 0, 0, 1)

@@ -1019,7 +1019,7 @@ Partial Class frmHistoryMain
             lbInfo.Text = ""
 
             BuildSelect(ex)
-            ds = dbHelper.ExecuteDataset(strconn, CommandType.Text, ex)        'retrieve sql statement results  
+            ds = dbCmds.SelectQuery(strconn, ex)        'retrieve sql statement results  
 
             ' Combining mode merges the rows of the previous report in Session("GridView") into
             ' the new result, so the total and any later random pick cover both.

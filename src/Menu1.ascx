@@ -1,0 +1,1 @@
+<%@ Control Inherits="MiteDex.Menu1" AutoEventWireup="false" %>
