@@ -14,4 +14,12 @@ Public Class LoginTests
         site.Login("s'a", "x")
         Assert.Equal("Invalid Credentials.", site.Text("lblerror"))
     End Sub
+
+    <Fact>
+    Public Sub Sa_logs_in_and_lands_on_the_empty_page_with_its_balance()
+        Dim site As New Site
+        site.Login("sa", "sa2026")
+        Assert.Contains("Choose a task from the menu.", site.Html)
+        Assert.Matches("^-?\d+$", site.Text("lblCredit1"))
+    End Sub
 End Class
