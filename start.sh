@@ -6,7 +6,7 @@ ROOT=$(cd "$(dirname "$0")" && pwd)
 VAR="$ROOT/var"
 PGPORT=54329
 export MONO_IOMAP=all
-mkdir -p "$VAR"/{phonebook,lists,spool,queue,mail,log}
+mkdir -p "$VAR"/{phonebook,lists,spool,queue,log}
 
 dotnet build "$ROOT/src/MiteDex.vbproj" -nologo -v q
 dotnet build "$ROOT/stubs/SqlServer/SqlServer.vbproj" -nologo -v q
