@@ -227,7 +227,7 @@ Partial Class PhGroups
                 .AllowEdit = True
             End With
 
-            Dim nPg As Integer
+            Dim nPg As Integer = dgrid1.CurrentPageIndex + 1
             Dim itemNum As Integer = Int(e.Item.ItemIndex)
 
             If dgrid1.CurrentPageIndex = 0 Then

@@ -10,7 +10,7 @@ Imports System.Text.RegularExpressions
 ''' </summary>
 Public Class Site
     Public Const Root As String = "http://127.0.0.1:8080/"
-    Private ReadOnly cookies As New CookieContainer
+    Public ReadOnly Cookies As New CookieContainer
     Public Html As String = ""
     Public Url As String = ""
 
@@ -77,7 +77,7 @@ Public Class Site
     End Function
 
     Private Function Send(ByVal req As HttpWebRequest) As String
-        req.CookieContainer = cookies
+        req.CookieContainer = Cookies
         Try
             Using resp As HttpWebResponse = req.GetResponse(), r As New StreamReader(resp.GetResponseStream())
                 Url = resp.ResponseUri.ToString()
