@@ -17,8 +17,8 @@ Public Class BuildSQL
             cols.Add(f.Name)
             cmd.Parameters.AddWithValue("@" & f.Name, If(f.GetValue(myUser), DBNull.Value))
         Next
-        cmd.CommandText = "INSERT INTO Users (" & String.Join(",", cols.ToArray(GetType(String))) & _
-            ") VALUES (@" & String.Join(",@", cols.ToArray(GetType(String))) & ")"
+        cmd.CommandText = "INSERT INTO Users (" & String.Join(",", CType(cols.ToArray(GetType(String)), String())) & _
+            ") VALUES (@" & String.Join(",@", CType(cols.ToArray(GetType(String)), String())) & ")"
         Return cmd
     End Function
 
