@@ -97,7 +97,7 @@ Public Class frmSendSMSGroup
             credit = dbUserAdmin.DebitAccount(UserId, debits, amount, res)
             Session("Cr") = credit
             CreateFile(debits)
-            OpenWindow(amount, debits)
+            OpenWindow(CInt(txtCnt.Text), debits)
         Catch eX As Exception
             lblError.Text = eX.Message
         End Try
@@ -196,7 +196,11 @@ Public Class frmSendSMSGroup
             'write recipients
             Dim dset As DataSet
             Dim dv As DataView
-            dset = xmlCmd.LoadData(Session("UserID"), Session("xsdPath"))
+            If Session("credit") = "-1" AndAlso (set_menu() = "3" OrElse (set_menu() <> "2" AndAlso Not rbown.Checked)) Then
+                dset = xmlCmd.LoadData(Session("Owner"), Session("xsdPath"))
+            Else
+                dset = xmlCmd.LoadData(Session("UserID"), Session("xsdPath"))
+            End If
             dv = New DataView
             With dv
                 .Table = dset.Tables(1)

@@ -84,7 +84,7 @@ Partial Public Class frmSendSMSList
             credit = dbUserAdmin.DebitAccount(UserId, debits, amount, res)
             Session("Cr") = credit
             CreateFile(debits)
-            OpenWindow(amount, debits)
+            OpenWindow(CInt(txtCnt.Text), debits)
         Catch Ex As Exception
             lblError.Text = Ex.Message()
         End Try
@@ -260,7 +260,7 @@ Partial Public Class frmSendSMSList
 
     End Sub
 
-    Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click
         'Clear the form except the recipient list
         Me.lstRecip.SelectedIndex = 0
         Me.txtmsg.Value = ""

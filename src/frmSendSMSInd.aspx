@@ -1,0 +1,65 @@
+<%@ Page MasterPageFile="~/Temp.Master" Inherits="MiteDex.frmSendSMSInd" AutoEventWireup="false" Title="Send SMS" %>
+<%@ Register TagPrefix="uc" TagName="ctrlCalendar" Src="~/ctrlCalendar.ascx" %>
+<asp:Content ContentPlaceHolderID="ContentPlaceHolder1" runat="server">
+<script type="text/javascript">
+function countChars(t) {
+    var n = 160 - t.value.length;
+    document.getElementById('<%= txtChar.ClientID %>').value = n < 0 ? (-n) + ' Characters Too Many!!!' : n + ' Characters Left...';
+}
+</script>
+<h3>Send SMS</h3>
+<asp:TextBox ID="txtUrl" runat="server" Visible="false" />
+<asp:TextBox ID="txtDebits" runat="server" Visible="false" />
+<asp:Label ID="lblError" runat="server" ForeColor="Red" />
+<table>
+    <tr>
+        <td>To:</td>
+        <td><asp:UpdatePanel ID="UpdatePanel1" runat="server"><ContentTemplate>
+            <asp:TextBox ID="txtRec" runat="server" />
+            <asp:Label ID="Label2" runat="server" Text="or from the phone book:" />
+            <asp:DropDownList ID="LstName" runat="server" AutoPostBack="true" />
+            <asp:RequiredFieldValidator ID="RequiredFieldValidator2" runat="server" ControlToValidate="txtRec" ErrorMessage="Enter a number." Display="Dynamic" />
+        </ContentTemplate></asp:UpdatePanel></td>
+    </tr>
+    <tr>
+        <td>Saved messages:</td>
+        <td><asp:UpdatePanel ID="UpdatePanel2" runat="server"><ContentTemplate>
+            <asp:DropDownList ID="lstmsg" runat="server" AutoPostBack="true" OnSelectedIndexChanged="lstmsg_SelectedIndexChanged" />
+            <asp:Button ID="btnDeleteMsg" runat="server" Text="Delete Message" CausesValidation="false" />
+            <asp:Label ID="Lb" runat="server" />
+        </ContentTemplate></asp:UpdatePanel></td>
+    </tr>
+    <tr>
+        <td>Message:</td>
+        <td><asp:UpdatePanel ID="UpdatePanel3" runat="server"><ContentTemplate>
+            <textarea id="txtmsg" runat="server" rows="5" cols="40" onkeyup="countChars(this)"></textarea>
+            <asp:Button ID="btnSaveMsg" runat="server" Text="Save Message" CausesValidation="false" />
+            <asp:RequiredFieldValidator ID="RequiredFieldValidator3" runat="server" ControlToValidate="txtmsg" ErrorMessage="Enter a message." Display="Dynamic" />
+        </ContentTemplate></asp:UpdatePanel></td>
+    </tr>
+    <tr>
+        <td></td>
+        <td><asp:UpdatePanel ID="UpdatePanel4" runat="server"><ContentTemplate>
+            <input id="txtChar" runat="server" type="text" value="160 Characters Left..." readonly="readonly" />
+        </ContentTemplate></asp:UpdatePanel></td>
+    </tr>
+    <tr>
+        <td>Send on (empty: now):</td>
+        <td><asp:UpdatePanel ID="UpdatePanel6" runat="server"><ContentTemplate>
+            <uc:ctrlCalendar ID="ctrlSched" runat="server" />
+            <asp:DropDownList ID="lstH" runat="server" />
+            <asp:Label ID="Label1" runat="server" Text=":" />
+            <asp:DropDownList ID="lstM" runat="server" />
+        </ContentTemplate></asp:UpdatePanel></td>
+    </tr>
+    <tr>
+        <td></td>
+        <td>
+            <asp:Button ID="btnSend" runat="server" Text="Send" />
+            <asp:Button ID="btnClear" runat="server" Text="Clear" CausesValidation="false" />
+            <asp:Button ID="btnList" runat="server" Text="Distribution Lists" CausesValidation="false" PostBackUrl="~/frmSendSMSList.aspx" />
+            <input id="Text1" runat="server" type="text" visible="false" />
+        </td>
+    </tr>
+</table>
+</asp:Content>
