@@ -38,7 +38,9 @@ fi
 dotnet "$ROOT/stubs/SqlServer/bin/SqlServer.dll" 14330 "Host=127.0.0.1;Port=$PGPORT;Username=postgres;Database=mitedex" \
     >"$VAR/log/sqlserver.log" 2>&1 &
 pids+=($!)
-/usr/bin/python3 -m aiosmtpd -n -l 127.0.0.1:25 -c aiosmtpd.handlers.Mailbox "$VAR/mail" >"$VAR/log/smtp.log" 2>&1 &
+# The password mail has a line longer than SMTP's 1000: the server takes longer lines.
+/usr/bin/python3 -c 'import sys, aiosmtpd.smtp as s; s.SMTP.line_length_limit = 1 << 16; from aiosmtpd.main import main; main(sys.argv[1:])' \
+    -n -l 127.0.0.1:25 -c aiosmtpd.handlers.Mailbox "$VAR/mail" >"$VAR/log/smtp.log" 2>&1 &
 pids+=($!)
 (cd "$ROOT/src" && exec fastcgi-mono-server4 /applications=/:. /socket=tcp:127.0.0.1:9000 \
     >"$VAR/log/mono.log" 2>&1) &

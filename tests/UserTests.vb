@@ -1,0 +1,211 @@
+Imports System.Configuration
+Imports System.Data.SqlClient
+Imports System.IO
+Imports System.Text.RegularExpressions
+Imports MiteDex.Tests.UserDb
+
+''' <summary>Rows and files for UserTests and DbTests: the database through the stand-in.</summary>
+Friend NotInheritable Class UserDb
+    Private Shared n As Integer
+
+    ''' <summary>A UserID no other run has used (Users.UID is 16 long).</summary>
+    Shared Function NewUid(ByVal prefix As String) As String
+        Return prefix & (DateTime.UtcNow.Ticks \ 10 Mod 100000000L).ToString() & Threading.Interlocked.Increment(n)
+    End Function
+
+    ''' <summary>The first row's columns joined by "|", Nothing when there is no row.</summary>
+    Shared Function Q(ByVal sql As String, ParamArray args() As Object) As String
+        Using cn As New SqlConnection(ConfigurationManager.AppSettings("strConn")), cmd As New SqlCommand(sql, cn)
+            For i As Integer = 0 To args.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, args(i))
+            Next
+            cn.Open()
+            Using r As SqlDataReader = cmd.ExecuteReader()
+                If Not r.Read() Then Return Nothing
+                Dim vals(r.FieldCount - 1) As String
+                For i As Integer = 0 To r.FieldCount - 1
+                    vals(i) = Convert.ToString(r(i))
+                Next
+                Return String.Join("|", vals)
+            End Using
+        End Using
+    End Function
+
+    Shared Sub AddRow(ByVal uid As String, ByVal owner As String, ByVal units As Integer, Optional ByVal src As String = "")
+        Q("INSERT INTO Users (UID, Owner, PIN, EmailAddr, SourceAddr, AllowedSMS, MaxAllowedSMS, Access, SendNotification) " &
+          "VALUES (@p0, @p1, 'pw1', @p2, @p3, @p4, 100, 0, 'no')", uid, owner, uid & "@test.local", src, units)
+    End Sub
+
+    Shared Function Units(ByVal uid As String) As Integer
+        Return CInt(Q("SELECT AllowedSMS FROM Users WHERE UID=@p0", uid))
+    End Function
+
+    Shared Function History(ByVal ref As Object) As String
+        Return Q("SELECT TransferFrom, TransferTo, TransferedUnits FROM TransferHistory WHERE id=@p0", CInt(ref))
+    End Function
+
+    ''' <summary>A path under var/ of the repository.</summary>
+    Shared Function VarPath(ByVal rel As String) As String
+        Dim d As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until Directory.Exists(Path.Combine(d.FullName, "var"))
+            d = d.Parent
+        Loop
+        Return Path.Combine(d.FullName, "var", rel)
+    End Function
+End Class
+
+''' <summary>Issue 7 over HTTP as sa: new user, update, password reset, credit/debit, delete.</summary>
+Public Class UserTests
+
+    Private Shared Function AsSa(ByVal page As String) As Site
+        Dim s As New Site
+        s.Login("sa", "sa2026")
+        s.Get(page)
+        Return s
+    End Function
+
+    Private Shared Function F(ParamArray kv() As String) As Dictionary(Of String, String)
+        Dim d As New Dictionary(Of String, String)
+        For i As Integer = 0 To kv.Length - 1 Step 2
+            d(kv(i)) = kv(i + 1)
+        Next
+        Return d
+    End Function
+
+    Private Shared Function Ref(ByVal s As Site, ByVal c As Integer) As String
+        Assert.Contains("frmRef1.aspx?C=" & c & "&", s.Url)
+        Return Regex.Match(s.Url, "Ref=(\d+)").Groups(1).Value
+    End Function
+
+    <Fact>
+    Public Sub New_user_with_units_debits_sa_writes_history_and_service_numbers()
+        Dim u As String = NewUid("nu")
+        Dim s As Site = AsSa("frmNewUser.aspx")
+        s.Post(F("lstAccess", "2 User with Different Services"), target:="lstAccess")
+        Dim before As Integer = Units("sa")
+        s.Post(F("txtUserID", u, "txtPwd", "pw1", "txtPwdConf", "pw1", "txtEmailAddr", "a@b.c", "txtUnits", "50", "txtnum", "1234"), "btnAdd")
+        Assert.Equal(before - 50, Units("sa"))
+        Assert.Equal("sa|" & u & "|50", History(Ref(s, 2)))
+        Assert.Equal("50|2|sa", Q("SELECT AllowedSMS, Access, Owner FROM Users WHERE UID=@p0", u))
+        Assert.Equal("1234", File.ReadAllText(VarPath("lists/" & u & "/ServiceNum.txt")).Trim())
+    End Sub
+
+    <Fact>
+    Public Sub Sub_user_with_permissions_1_and_2_is_created_and_logs_in()
+        Dim u As String = NewUid("su")
+        Dim s As Site = AsSa("frmNewUser.aspx")
+        s.Post(F("acc", "rbmaster"), target:="rbmaster")
+        s.Post(Nothing, "btnAdv")
+        s.Html = Regex.Replace(s.Html, "(<input[^>]*\$Ch4""[^>]*?)checked=""checked""", "$1")
+        s.Post(F("txtUserID", u, "txtPwd", "pw2", "txtPwdConf", "pw2", "txtEmailAddr", "a@b.c"), "btnAdd")
+        Ref(s, 2)
+        Assert.Equal("-1|12|sa", Q("SELECT AllowedSMS, SubUser, Owner FROM Users WHERE UID=@p0", u))
+        Dim sub1 As New Site
+        sub1.Login(u, "pw2")
+        Assert.Contains("Choose a task from the menu.", sub1.Html)
+    End Sub
+
+    <Fact>
+    Public Sub New_user_refusals_show_their_message_and_create_nothing()
+        Dim u As String = NewUid("nr")
+        Dim cases = New String()() {
+            New String() {"txtUserID", "a b" & u, "lblUserErr", "UserID characters not allowed."},
+            New String() {"txtUserID", "sa", "lblError", "UserID: 'sa' already exists"},
+            New String() {"chNot", "on", "lblhelp", "Enter MSISDN for Notification"},
+            New String() {"txtUnits", "999999999", "lblError", "Amount of Units to Tranfer > then Avalable Credit"}}
+        For Each c In cases
+            Dim s As Site = AsSa("frmNewUser.aspx")
+            Dim fields = F("txtUserID", u, "txtPwd", "pw1", "txtPwdConf", "pw1", "txtEmailAddr", "a@b.c", "txtUnits", "1")
+            fields(c(0)) = c(1)
+            s.Post(fields, "btnAdd")
+            Assert.Equal(c(3), s.Text(c(2)))
+            Assert.Null(Q("SELECT UID FROM Users WHERE UID=@p0 OR UID=@p1", u, "a b" & u))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Update_writes_email_and_max_allowed()
+        Dim u As String = NewUid("up")
+        AddRow(u, "sa", 5)
+        Dim s As Site = AsSa("frmUpdateUser.aspx")
+        s.Post(F("dlUsers", u), target:="dlUsers")
+        Assert.Contains("value=""" & u & "@test.local""", s.Html)
+        s.Post(F("txtEmailAddr", "new@test.local", "txtMaxAllowed", "7"), "btnEdit")
+        Assert.Equal("User '" & u & "' was successfully Updated", s.Text("lblInfo"))
+        Assert.Equal("new@test.local|7|5", Q("SELECT EmailAddr, MaxAllowedSMS, AllowedSMS FROM Users WHERE UID=@p0", u))
+    End Sub
+
+    <Fact>
+    Public Sub Password_reset_mails_a_new_pin_that_logs_in()
+        Dim u As String = NewUid("pw")
+        AddRow(u, "sa", 0)
+        Dim s As Site = AsSa("frmUpdateUser.aspx")
+        s.Post(F("dlUsers", u), target:="dlUsers")
+        s.Post(Nothing, "btnReset")
+        Assert.Equal("", s.Text("lblError"))
+        Assert.Equal("E-mail with new password has been sent.", s.Text("lblInfo"))
+        Dim mail As String = Directory.GetFiles(VarPath("mail/new")).Select(Function(p) File.ReadAllText(p)).
+            Single(Function(t) t.Contains("userID:" & u & " "))
+        Assert.Contains(u & "@test.local", mail)
+        Assert.Contains("admin@mitedex.local", mail)
+        Dim pin As String = Regex.Match(mail, "is: (\w+)").Groups(1).Value
+        Assert.Equal(pin, Q("SELECT PIN FROM Users WHERE UID=@p0", u))
+        Dim s2 As New Site
+        s2.Login(u, pin)
+        Assert.Contains("Choose a task from the menu.", s2.Html)
+    End Sub
+
+    <Fact>
+    Public Sub Credit_20_then_debit_10_moves_units_with_history_and_notification()
+        Dim u As String = NewUid("cr")
+        AddRow(u, "sa", 0, "0917" & u.Substring(2))
+        Dim s As Site = AsSa("frmCreditAcc.aspx")
+        s.Post(F("dlUsers", u), target:="dlUsers")
+        Dim before As Integer = Units("sa")
+        s.Post(F("txtUnits", "20", "chNot", "on"), "btnTrans")
+        Assert.Equal("sa|" & u & "|20", History(Ref(s, 1)))
+        Assert.Equal(20, Units(u))
+        Assert.Equal(before - 20, Units("sa"))
+        Assert.Contains(Directory.GetFiles(VarPath("queue/sms")).Select(Function(p) File.ReadAllText(p)),
+            Function(t) t.Contains("SUB:0917" & u.Substring(2) & ",MiteDex,sa,Your MiteDex account was credited with 20 units ;"))
+
+        s.Get("frmCreditAcc.aspx")
+        s.Post(F("dlUsers", u), target:="dlUsers")
+        s.Post(F("dir", "RBtn2", "txtUnits", "10"), "btnTrans")
+        Assert.Equal(u & "|sa|10", History(Ref(s, 7)))
+        Assert.Equal(10, Units(u))
+        Assert.Equal(before - 10, Units("sa"))
+    End Sub
+
+    <Fact>
+    Public Sub Credit_page_refusals_show_their_message_and_move_nothing()
+        Dim u As String = NewUid("cx")
+        AddRow(u, "sa", 5)
+        Dim cases = New String()() {
+            New String() {"RBtn1", "abc", "'Amount to Transfer' must be numeric"},
+            New String() {"RBtn1", "0", "'Amount to Transfer' must be > than 0"},
+            New String() {"RBtn1", "999999999", "'Amount to Transfer' > 'Credits'"},
+            New String() {"RBtn2", "6", "'Amount to Transfer' > 'Available Credit'"}}
+        For Each c In cases
+            Dim s As Site = AsSa("frmCreditAcc.aspx")
+            s.Post(F("dlUsers", u), target:="dlUsers")
+            s.Post(F("dir", c(0), "txtUnits", c(1)), "btnTrans")
+            Assert.Equal(c(2), s.Text("lblCrErr"))
+        Next
+        Assert.Equal(5, Units(u))
+        Assert.Null(Q("SELECT id FROM TransferHistory WHERE TransferTo=@p0 OR TransferFrom=@p0", u))
+    End Sub
+
+    <Fact>
+    Public Sub Delete_returns_the_units_to_sa_with_a_history_row()
+        Dim u As String = NewUid("de")
+        AddRow(u, "sa", 30)
+        Dim s As Site = AsSa("frmUpdateUser.aspx")
+        s.Post(F("dlUsers", u), target:="dlUsers")
+        Dim before As Integer = Units("sa")
+        s.Post(Nothing, "btnDelete")
+        Assert.Equal(u & "|sa|30", History(Ref(s, 6)))
+        Assert.Equal(before + 30, Units("sa"))
+        Assert.Null(Q("SELECT UID FROM Users WHERE UID=@p0", u))
+    End Sub
+End Class
