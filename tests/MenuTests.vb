@@ -1,34 +1,17 @@
-Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Text.RegularExpressions
+Imports MiteDex.Tests.UserDb
 
 ''' <summary>Login, the menus by role, logout, the receipt page and Contact Us, over HTTP.</summary>
 Public Class MenuTests
-    Private Shared ReadOnly MailDir As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "var", "mail", "new"))
+    Private Shared ReadOnly MailDir As String = VarPath("mail/new")
 
     ''' <summary>Inserts a user with a unique name (letter + clock) and returns the name.</summary>
     Private Shared Function NewUser(ByVal letter As String, ByVal access As Integer, ByVal units As Integer, Optional ByVal owner As String = Nothing, Optional ByVal subUser As String = "") As String
         Dim uid As String = letter & (DateTime.Now.Ticks Mod 100000000000000L).ToString()
-        Using cn As New SqlConnection(Configuration.ConfigurationManager.AppSettings("strConn")),
-              cmd As New SqlCommand("insert into Users (UID, Owner, PIN, AllowedSMS, MaxAllowedSMS, Access, SubUser) values (@uid, @owner, 'pw1', @units, 1000, @access, @sub)", cn)
-            cmd.Parameters.AddWithValue("@uid", uid)
-            cmd.Parameters.AddWithValue("@owner", If(owner, uid))
-            cmd.Parameters.AddWithValue("@units", units)
-            cmd.Parameters.AddWithValue("@access", access)
-            cmd.Parameters.AddWithValue("@sub", subUser)
-            cn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
+        Q("insert into Users (UID, Owner, PIN, AllowedSMS, MaxAllowedSMS, Access, SubUser) values (@p0, @p1, 'pw1', @p2, 1000, @p3, @p4)",
+          uid, If(owner, uid), units, access, subUser)
         Return uid
-    End Function
-
-    Private Shared Function Units(ByVal uid As String) As String
-        Using cn As New SqlConnection(Configuration.ConfigurationManager.AppSettings("strConn")),
-              cmd As New SqlCommand("select AllowedSMS from Users where UID = @uid", cn)
-            cmd.Parameters.AddWithValue("@uid", uid)
-            cn.Open()
-            Return cmd.ExecuteScalar().ToString()
-        End Using
     End Function
 
     ''' <summary>True when the menu link whose id ends in _id is rendered as a live link.</summary>
@@ -51,9 +34,9 @@ Public Class MenuTests
     <Fact>
     Public Sub Sa_sees_MenuAdmin_with_its_balance_and_logs_out_to_the_login_box()
         Dim site As New Site
-        Dim before As String = Units("sa")
+        Dim before As String = CStr(Units("sa"))
         site.Login("sa", "sa2026")
-        Assert.Contains(site.Text("lblCredit1"), {before, Units("sa")})
+        Assert.Contains(site.Text("lblCredit1"), {before, CStr(Units("sa"))})
         Assert.Equal(" sa", site.Text("lblLogged"))
         For Each hyp In {"Hyp1", "Hyp8", "Hyp9", "Hyp10", "Hyp11", "Hyp14", "Hyp17", "Hyp18"}
             Assert.True(Enabled(site, hyp), hyp)

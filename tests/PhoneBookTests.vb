@@ -1,22 +1,13 @@
-Imports System.Configuration
-Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Net
 Imports System.Text
 Imports System.Text.RegularExpressions
+Imports MiteDex.Tests.UserDb
 
 ' The phone book pages over HTTP, each test with a new user whose phone book is
 ' var/phonebook/(user).xml; then xmlCmd itself, with the xmlPath of App.config.
 Public Class PhoneBookTests
-    Private Shared ReadOnly Root As String = FindRoot(AppDomain.CurrentDomain.BaseDirectory)
     Private Shared ReadOnly Xsd As String = Path.Combine(Root, "src", "mtc.xsd")
-
-    Private Shared Function FindRoot(ByVal d As String) As String
-        Do Until File.Exists(Path.Combine(d, "src", "mtc.xsd"))
-            d = Path.GetDirectoryName(d.TrimEnd("/"c))
-        Loop
-        Return d
-    End Function
 
     Private Shared Function NewUid() As String
         Return "pb" & Guid.NewGuid().ToString("N").Substring(0, 12)
@@ -25,11 +16,7 @@ Public Class PhoneBookTests
     ' A new user, logged in; with grn, the phone book first holds that group and members M01...
     Private Shared Function LogIn(ByRef uid As String, Optional ByVal grn As String = Nothing, Optional ByVal count As Integer = 0) As Site
         uid = NewUid()
-        Using cn As New SqlConnection(ConfigurationManager.AppSettings("strConn")), cmd As New SqlCommand("INSERT INTO Users (UID, PIN, Access) VALUES (@uid, 'pw1', 0)", cn)
-            cmd.Parameters.AddWithValue("@uid", uid)
-            cn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
+        Q("INSERT INTO Users (UID, PIN, Access) VALUES (@p0, 'pw1', 0)", uid)
         If grn IsNot Nothing Then
             Dim ds As New DataSet
             ds.ReadXmlSchema(Xsd)
@@ -45,7 +32,7 @@ Public Class PhoneBookTests
     End Function
 
     Private Shared Function BookFile(ByVal uid As String) As String
-        Return Path.Combine(Root, "var", "phonebook", uid & ".xml")
+        Return VarPath(Path.Combine("phonebook", uid & ".xml"))
     End Function
 
     Private Shared Function Book(ByVal uid As String) As DataSet
@@ -62,14 +49,6 @@ Public Class PhoneBookTests
 
     Private Shared Function Groups(ByVal uid As String) As String()
         Return Book(uid).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("group"))).ToArray()
-    End Function
-
-    Private Shared Function F(ParamArray kv() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i As Integer = 0 To kv.Length - 1 Step 2
-            d(kv(i)) = kv(i + 1)
-        Next
-        Return d
     End Function
 
     Private Shared Function Grid(ByVal site As Site) As String

@@ -1,6 +1,6 @@
-Imports System.Data.SqlClient
 Imports System.Globalization
 Imports System.Text.RegularExpressions
+Imports MiteDex.Tests.UserDb
 
 ''' <summary>Reports over HTTP; the rows the SMS gateway would write are inserted here.</summary>
 Public Class ReportTests
@@ -10,26 +10,8 @@ Public Class ReportTests
     Private Const User = "insert into Users (UID, Owner, PIN, SourceAddr, AllowedSMS, MaxAllowedSMS, Access, SubUser) values (@p0, @p1, 'pw1', @p2, 100, 1000, 0, '')"
     Private Const Sent = "insert into SentSMS (uid, source, dest, sms, appname, logdate, status) values (@p0, @p1, @p2, @p3, 'app', @p4, @p5)"
 
-    Private Shared Function Db(sql As String, ParamArray v() As Object) As Object
-        Using cn As New SqlConnection(Configuration.ConfigurationManager.AppSettings("strConn")), cmd As New SqlCommand(sql, cn)
-            For i As Integer = 0 To v.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, v(i))
-            Next
-            cn.Open()
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Function Stamp() As String
         Return (DateTime.Now.Ticks \ 10 Mod 1000000000L).ToString("D9")
-    End Function
-
-    Private Shared Function F(ParamArray kv() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i As Integer = 0 To kv.Length - 2 Step 2
-            d(kv(i)) = kv(i + 1)
-        Next
-        Return d
     End Function
 
     Private Shared Function Grid(site As Site) As String
@@ -44,7 +26,7 @@ Public Class ReportTests
     End Function
 
     Private Shared Function Rows(table As String, col As String, value As String) As Integer
-        Return CInt(Db("select count(*) from " & table & " where " & col & " = @p0", value))
+        Return CInt(Q("select count(*) from " & table & " where " & col & " = @p0", value))
     End Function
 
     Private Shared Function Distinct(text As String, pattern As String) As Integer
@@ -73,23 +55,23 @@ Public Class ReportTests
         Dim s As String = Stamp()
         For Each u As String In {"L", "M"}
             Dim num As String = If(u = "L", "7", "8") & s
-            Db(User, u & s, "sa", num)
-            Db("insert into TransferHistory (TransferFrom, TransferTo, TransferedUnits, DateOfTransfer, Interface) values ('sa', @p0, @p1, @p2, 'Web')", u & s, CInt(s.Substring(3)) * 10 + If(u = "L", 1, 2), At(s))
-            Db(Sent, u & s, num, "5" & s, "t" & u & s, At(s), 0)
-            Db(Sent, u & s, num, "5" & s, "f" & u & s, At(s), 3)
-            Db("insert into ReceivedSMS (msisdn, destadr, sms, received) values (@p0, @p1, @p2, @p3)", "6" & s, num, "r" & u & s, At(s))
-            Db("insert into Receipts (source, dest, msg_id, received) values (@p0, @p1, @p2, @p3)", "6" & s, num, "d" & u & s, At(s))
+            Q(User, u & s, "sa", num)
+            Q("insert into TransferHistory (TransferFrom, TransferTo, TransferedUnits, DateOfTransfer, Interface) values ('sa', @p0, @p1, @p2, 'Web')", u & s, CInt(s.Substring(3)) * 10 + If(u = "L", 1, 2), At(s))
+            Q(Sent, u & s, num, "5" & s, "t" & u & s, At(s), 0)
+            Q(Sent, u & s, num, "5" & s, "f" & u & s, At(s), 3)
+            Q("insert into ReceivedSMS (msisdn, destadr, sms, received) values (@p0, @p1, @p2, @p3)", "6" & s, num, "r" & u & s, At(s))
+            Q("insert into Receipts (source, dest, msg_id, received) values (@p0, @p1, @p2, @p3)", "6" & s, num, "d" & u & s, At(s))
         Next
-        Db(Sent, "L" & s, "7" & s, "5" & s, "oL" & s, At(s).AddMonths(-8), 0)
+        Q(Sent, "L" & s, "7" & s, "5" & s, "oL" & s, At(s).AddMonths(-8), 0)
         Return s
     End Function
 
     ''' <summary>A limited user P with sent rows p01..p11 of today (p01 oldest); returns its stamp.</summary>
     Private Shared Function Many() As String
         Dim s As String = Stamp()
-        Db(User, "P" & s, "P" & s, "7" & s)
+        Q(User, "P" & s, "P" & s, "7" & s)
         For i As Integer = 1 To 11
-            Db(Sent, "P" & s, "7" & s, "5", "p" & i.ToString("00") & s, DateTime.Today.AddSeconds(i), 0)
+            Q(Sent, "P" & s, "7" & s, "5", "p" & i.ToString("00") & s, DateTime.Today.AddSeconds(i), 0)
         Next
         Return s
     End Function
@@ -201,9 +183,9 @@ Public Class ReportTests
     Public Sub Competition_report_selects_by_name_date_and_answer_picks_at_random_exports_and_prints()
         Dim s As String = Stamp()
         Dim c As String = "C" & s
-        Db("insert into compsetup (uid, compname, begint, endt, smsreply, sendref) values ('sa', @p0, 'x', 'y', 'r', 'n')", c)
+        Q("insert into compsetup (uid, compname, begint, endt, smsreply, sendref) values ('sa', @p0, 'x', 'y', 'r', 'n')", c)
         For Each row As Object() In {New Object() {"61", "A", 0}, New Object() {"62", "B", 0}, New Object() {"63", "A", -8}}
-            Db("insert into competition (compname, msisdn, answer, dt) values (@p0, @p1, @p2, @p3)", c, row(0) & s, row(1), DateTime.Now.AddMonths(row(2)))
+            Q("insert into competition (compname, msisdn, answer, dt) values (@p0, @p1, @p2, @p3)", c, row(0) & s, row(1), DateTime.Now.AddMonths(row(2)))
         Next
         Try
             Dim site As Site = Open("sa", "frmCompAdmin.aspx")
@@ -226,16 +208,16 @@ Public Class ReportTests
             Assert.Contains("61" & s, site.Html)
             Assert.DoesNotContain("62" & s, site.Html)
         Finally
-            Db("delete from competition where compname = @p0", c)
-            Db("delete from compsetup where compname = @p0", c)
+            Q("delete from competition where compname = @p0", c)
+            Q("delete from compsetup where compname = @p0", c)
         End Try
     End Sub
 
     <Fact>
     Public Sub Vote_report_selects_by_name_and_exports()
         Dim v As String = "V" & Stamp()
-        Db("insert into votesetup (uid, voteid, begint, endt, smsreply, replyifnotinlist) values ('sa', @p0, 'x', 'y', 'r', 'n')", v)
-        Db("insert into votes (voteid, name, cnt) values (@p0, @p1, 5)", v, "red" & v)
+        Q("insert into votesetup (uid, voteid, begint, endt, smsreply, replyifnotinlist) values ('sa', @p0, 'x', 'y', 'r', 'n')", v)
+        Q("insert into votes (voteid, name, cnt) values (@p0, @p1, 5)", v, "red" & v)
         Try
             Dim site As Site = Open("sa", "frmServVoteAdmin.aspx")
             site.Post(F("dList1", v), "btnSelect")
@@ -244,8 +226,8 @@ Public Class ReportTests
             Assert.StartsWith("<style>", site.Html)
             Assert.Contains("<td>red" & v & "</td><td>5</td>", site.Html)
         Finally
-            Db("delete from votes where voteid = @p0", v)
-            Db("delete from votesetup where voteid = @p0", v)
+            Q("delete from votes where voteid = @p0", v)
+            Q("delete from votesetup where voteid = @p0", v)
         End Try
     End Sub
 End Class

@@ -1,36 +1,19 @@
-Imports System.Data.SqlClient
 Imports System.IO
+Imports MiteDex.Tests.UserDb
 
 ''' <summary>Sending SMS to a number, a group and a list, over HTTP. Debit setting of the site:
 ''' "2-091,092;1-", so 091/092 numbers cost 2 units and the rest 1.</summary>
 Public Class SendTests
-    Private Shared ReadOnly Var As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "var"))
+    Private Shared ReadOnly Var As String = VarPath("")
 
     ''' <summary>A user of its own (unique name), logged in on a new Site; a sub-user when an owner is given.</summary>
     Private Shared Function NewUser(ByVal units As Integer, ByVal max As Integer, ByRef site As Site, Optional ByVal owner As String = Nothing, Optional ByVal subUser As String = "") As String
         Dim uid As String = "s" & (DateTime.Now.Ticks Mod 100000000000000L).ToString()
-        Using cn As New SqlConnection(Configuration.ConfigurationManager.AppSettings("strConn")),
-              cmd As New SqlCommand("insert into Users (UID, Owner, PIN, SourceAddr, AllowedSMS, MaxAllowedSMS, Access, SubUser) values (@uid, @owner, 'pw6', 'SRC6', @units, @max, 0, @sub)", cn)
-            cmd.Parameters.AddWithValue("@owner", If(owner, uid))
-            cmd.Parameters.AddWithValue("@sub", subUser)
-            cmd.Parameters.AddWithValue("@uid", uid)
-            cmd.Parameters.AddWithValue("@units", units)
-            cmd.Parameters.AddWithValue("@max", max)
-            cn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
+        Q("insert into Users (UID, Owner, PIN, SourceAddr, AllowedSMS, MaxAllowedSMS, Access, SubUser) values (@p0, @p1, 'pw6', 'SRC6', @p2, @p3, 0, @p4)",
+          uid, If(owner, uid), units, max, subUser)
         site = New Site
         site.Login(uid, "pw6")
         Return uid
-    End Function
-
-    Private Shared Function Units(ByVal uid As String) As Integer
-        Using cn As New SqlConnection(Configuration.ConfigurationManager.AppSettings("strConn")),
-              cmd As New SqlCommand("select AllowedSMS from Users where UID = @uid", cn)
-            cmd.Parameters.AddWithValue("@uid", uid)
-            cn.Open()
-            Return CInt(cmd.ExecuteScalar())
-        End Using
     End Function
 
     ''' <summary>The phone book: group "g" holding the numbers, and one saved message.</summary>
