@@ -12,13 +12,12 @@ Public Class BuildSQL
     ''' </summary>
     Public Shared Function InsertUser(ByVal myUser As UserDetails) As SqlCommand
         Dim cmd As New SqlCommand()
-        Dim cols As New ArrayList
+        Dim cols As New List(Of String)
         For Each f As FieldInfo In GetType(UserDetails).GetFields()
             cols.Add(f.Name)
             cmd.Parameters.AddWithValue("@" & f.Name, If(f.GetValue(myUser), DBNull.Value))
         Next
-        cmd.CommandText = "INSERT INTO Users (" & String.Join(",", CType(cols.ToArray(GetType(String)), String())) & _
-            ") VALUES (@" & String.Join(",@", CType(cols.ToArray(GetType(String)), String())) & ")"
+        cmd.CommandText = "INSERT INTO Users (" & String.Join(",", cols) & ") VALUES (@" & String.Join(",@", cols) & ")"
         Return cmd
     End Function
 
