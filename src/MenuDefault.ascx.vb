@@ -93,7 +93,7 @@ Public Class MenuDefault
                     lblerror.Text = "User details are incorrect."
                     lblerror.Visible = True
                 End If
-            Catch ex As Exception
+            Catch ex As Exception When Not TypeOf ex Is Threading.ThreadAbortException
 
                 lblerror.Text = ex.Message
                 lblerror.Visible = True
