@@ -96,7 +96,7 @@ Public Class frmRef1
                     Me.lb5.Text = Server.HtmlEncode(Request.QueryString("debits"))
                     If Len(Trim(Request.QueryString("dt"))) > 0 Then
                         dt = Request.QueryString("dt")
-                        Me.lb6.Text = Format(dt, "dd-MMM-yyyy hh:mm")
+                        Me.lb6.Text = Format(dt, "dd-MMM-yyyy HH:mm")
                     Else
                         Me.lb6.Text = "Now"
                     End If
@@ -114,7 +114,7 @@ Public Class frmRef1
                     Me.lb4.Text = Server.HtmlEncode(Request.QueryString("debits"))
                     If Len(Trim(Request.QueryString("dt"))) > 0 Then
                         dt = Request.QueryString("dt")
-                        Me.lb5.Text = Format(dt, "dd-MMM-yyyy hh:mm")
+                        Me.lb5.Text = Format(dt, "dd-MMM-yyyy HH:mm")
                     Else
                         Me.lb5.Text = "Now"
                     End If

@@ -352,8 +352,8 @@ Public Class frmSendSMSGroup
         Dim url As String
         url = "frmRef1.aspx?"
         url &= "C=3&"
-        url &= "To=" & lstRecip.SelectedValue & "&"
-        url &= "Msg=" & Left(txtmsg.Value, 20) & "&"
+        url &= "To=" & Server.UrlEncode(lstRecip.SelectedValue) & "&"
+        url &= "Msg=" & Server.UrlEncode(Left(txtmsg.Value, 20)) & "&"
         url += "From=" & Session("UserID") + "&"
         url &= "cnt=" & cnt & "&"
         url &= "debits=" & debits & "&"

@@ -105,7 +105,7 @@ Partial Public Class frmSendSMSInd
 
         Dim dt As String
         Dim due As String
-        dt = Format(Now(), "yymmddhhmmss")
+        dt = Format(Now(), "yyMMddHHmmss")
         Dim filen As String
         filen = sp + Session("userid") + "_" + dt + ".sms"
 
@@ -241,8 +241,8 @@ Partial Public Class frmSendSMSInd
         Dim l As String
         l = "frmRef1.aspx?"
         l = l & "C=5&"
-        l = l & "To=" & txtRec.Text & "&"
-        l = l & "Msg=" & Left(txtmsg.Value, 20) & "&"
+        l = l & "To=" & Server.UrlEncode(txtRec.Text) & "&"
+        l = l & "Msg=" & Server.UrlEncode(Left(txtmsg.Value, 20)) & "&"
         l += "From=" & Session("UserID") + "&"
         l = l & "debits=" & CStr(debits) & "&"
         l = l & "dt=" & dt

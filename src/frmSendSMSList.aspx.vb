@@ -121,7 +121,7 @@ Partial Public Class frmSendSMSList
         Dim pth, tx, sc, lst, cd, tim As String
         tx = ConfigurationManager.AppSettings("BulkSMSPath")
         lst = ConfigurationManager.AppSettings("ListPath")
-        tim = Format(Now, "yymmddhhmmss")
+        tim = Format(Now, "yyMMddHHmmss")
 
 
         pth = tx + Session("userid") + "_" + tim + ".sms"

@@ -16,11 +16,11 @@ Public Class SendTests
         Return uid
     End Function
 
-    ''' <summary>The phone book: group "g" holding the numbers, and one saved message.</summary>
+    ''' <summary>The phone book: group "vc R&D" holding the numbers, and one saved message.</summary>
     Private Shared Sub PhoneBook(ByVal uid As String, ByVal msg As String, ParamArray numbers As String())
-        Dim xml As String = "<phonebook xmlns=""http://tempuri.org/mtc.xsd""><groups><group>g</group></groups>"
+        Dim xml As String = "<phonebook xmlns=""http://tempuri.org/mtc.xsd""><groups><group>vc R&amp;D</group></groups>"
         For Each n In numbers
-            xml &= "<member><name>n" & n & "</name><cell>" & n & "</cell><grn>g</grn></member>"
+            xml &= "<member><name>n" & n & "</name><cell>" & n & "</cell><grn>vc R&amp;D</grn></member>"
         Next
         File.WriteAllText(Path.Combine(Var, "phonebook", uid & ".xml"), xml & "<messages><message>" & msg & "</message></messages></phonebook>")
     End Sub
@@ -48,7 +48,7 @@ Public Class SendTests
         Dim site As Site = Nothing
         Dim uid As String = NewUser(10, 5, site)
         site.Get("frmSendSMSInd.aspx")
-        site.Post(New Dictionary(Of String, String) From {{"txtRec", "0921234567"}, {"txtmsg", "hello now"}}, "btnSend")
+        site.Post(New Dictionary(Of String, String) From {{"txtRec", "0921234567"}, {"txtmsg", "hello" & vbCrLf & "now"}}, "btnSend")
         Assert.Equal(8, Units(uid))
         Assert.Equal({"txt" & vbLf & "SUB:0921234567,SRC6," & uid & ",hello now;"}, Queued(uid))
         Assert.Null(Spool(uid))
@@ -56,16 +56,20 @@ Public Class SendTests
     End Sub
 
     <Fact>
-    Public Sub Send_with_a_date_writes_a_spool_file_with_its_due_line()
+    Public Sub Send_with_a_date_writes_a_spool_file_with_its_due_line_and_shows_the_receipt()
         Dim site As Site = Nothing
         Dim uid As String = NewUser(10, 5, site)
         site.Get("frmSendSMSInd.aspx")
-        site.Post(New Dictionary(Of String, String) From {{"txtRec", "0441234567"}, {"txtmsg", "later"}, {"lblDate", "25-Dec-2030"}, {"lstH", "10"}, {"lstM", "30"}}, "btnSend")
+        site.Post(New Dictionary(Of String, String) From {{"txtRec", "0441234567"}, {"txtmsg", "Tom & Jerry #1"}, {"lblDate", "25-Dec-2030"}, {"lstH", "14"}, {"lstM", "30"}}, "btnSend")
         Assert.Equal(9, Units(uid))
         Dim text As String = Spool(uid)
-        Assert.Contains("UID:" & uid & vbLf & "DUE:25-Dec-2030 10:30" & vbLf, text)
-        Assert.Contains("MSG:later" & vbLf & "0441234567", text)
+        Assert.Contains("UID:" & uid & vbLf & "DUE:25-Dec-2030 14:30" & vbLf, text)
+        Assert.Contains("MSG:Tom & Jerry #1" & vbLf & "0441234567", text)
         Assert.Empty(Queued(uid))
+        Dim name As String = Path.GetFileNameWithoutExtension(Directory.GetFiles(Path.Combine(Var, "spool"), uid & "_*.sms").Single())
+        Dim named As Date = DateTime.ParseExact(name.Substring(uid.Length + 1), "yyMMddHHmmss", Nothing)
+        Assert.InRange(named, DateTime.Now.AddMinutes(-1), DateTime.Now)
+        Assert.Equal({"Tom & Jerry #1 ...", uid, "1", "25-Dec-2030 14:30"}, {site.Text("lb2"), site.Text("lb3"), site.Text("lb4"), site.Text("lb5")})
     End Sub
 
     <Fact>
@@ -74,10 +78,11 @@ Public Class SendTests
         Dim uid As String = NewUser(20, 5, site)
         PhoneBook(uid, "hi all", "0911111111", "0922222222", "0443333333")
         site.Get("frmSendSMSGroup.aspx")
-        SendSaved(site, New Dictionary(Of String, String) From {{"lstRecip", "g"}})
+        SendSaved(site, New Dictionary(Of String, String) From {{"lstRecip", "vc R&D"}})
         Assert.Equal(15, Units(uid))
         Assert.EndsWith("MSG:hi all" & vbLf & "0911111111" & vbLf & "0922222222" & vbLf & "0443333333" & vbLf, Spool(uid))
-        Assert.Contains("frmRef1.aspx?C=3&To=g&", site.Url)
+        Assert.Contains("frmRef1.aspx?C=3&To=vc+R%26D&", site.Url)
+        Assert.Equal("vc R&D", site.Text("lb1"))
         Assert.Contains("&cnt=3&debits=5&", site.Url)
     End Sub
 
@@ -106,13 +111,13 @@ Public Class SendTests
         PhoneBook(owner, "hi all", "0441111111")
         Dim uid As String = NewUser(-1, 5, site, owner, "3")
         site.Get("frmSendSMSGroup.aspx")
-        site.Post(New Dictionary(Of String, String) From {{"lstRecip", "g"}, {"txtmsg", "from sub"}}, "btnSend")
+        site.Post(New Dictionary(Of String, String) From {{"lstRecip", "vc R&D"}, {"txtmsg", "from sub"}}, "btnSend")
         Assert.Equal(9, Units(owner))
         Assert.EndsWith("MSG:from sub" & vbLf & "0441111111" & vbLf, Spool(uid))
     End Sub
 
     <Theory>
-    <InlineData(20, 5, 0, "Group 'g' is empty.")>
+    <InlineData(20, 5, 0, "Group 'vc R&D' is empty.")>
     <InlineData(20, 2, 3, "Your account is set to send maximum of 2 SMS per time. ")>
     <InlineData(0, 5, 3, "Insufficient Credit. Please credit your account.")>
     Public Sub A_group_send_is_refused_when_empty_too_big_or_unpaid(ByVal credit As Integer, ByVal max As Integer, ByVal size As Integer, ByVal message As String)
@@ -120,7 +125,7 @@ Public Class SendTests
         Dim uid As String = NewUser(credit, max, site)
         PhoneBook(uid, "hi all", {"0441111111", "0442222222", "0443333333"}.Take(size).ToArray())
         site.Get("frmSendSMSGroup.aspx")
-        SendSaved(site, New Dictionary(Of String, String) From {{"lstRecip", "g"}})
+        SendSaved(site, New Dictionary(Of String, String) From {{"lstRecip", "vc R&D"}})
         Assert.Equal(message, site.Text("lblError"))
         Assert.Equal(credit, Units(uid))
         Assert.Null(Spool(uid))
