@@ -61,7 +61,7 @@ Public Class frmUpdateUser
         Dim strsub As String
         lblCr.Text = ""
         If Session("Access") = 0 Then        ' limited user
-            myUser = CType(Session("myUser"), UserDetails)
+            myUser = dbUserAdmin.SelectUserDetails(Session("UserID"))
             If myUser.AllowedSMS = -1 Then
                 lblCr.Text = "When -1 user '" + myUser.UID + "' is sub-user of '" + myUser.Owner + "'"
                 UpdatePanel6.Visible = True
@@ -148,7 +148,7 @@ Public Class frmUpdateUser
     Private Sub btnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
 
         Dim myUser As New UserDetails
-        If dlUsers.SelectedIndex = 0 Then
+        If dlUsers.SelectedIndex = 0 And Session("Access") <> 0 Then
             lblError.Text = "Select User"
             Exit Sub
         End If

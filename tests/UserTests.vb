@@ -66,15 +66,30 @@ Public Class UserTests
     End Sub
 
     <Fact>
-    Public Sub Update_writes_email_and_max_allowed()
+    Public Sub Update_writes_email_and_max_allowed_and_a_user_updates_its_own_account()
         Dim u As String = NewUid("up")
         AddRow(u, "sa", 5)
         Dim s As Site = AsSa("frmUpdateUser.aspx")
         s.Post(F("dlUsers", u), target:="dlUsers")
         Assert.Contains("value=""" & u & "@test.local""", s.Html)
+        Assert.DoesNotMatch("<select [^>]*\$lstAccess""[^>]*disabled", s.Html)
         s.Post(F("txtEmailAddr", "new@test.local", "txtMaxAllowed", "7"), "btnEdit")
         Assert.Equal("User '" & u & "' was successfully Updated", s.Text("lblInfo"))
         Assert.Equal("new@test.local|7|5", Q("SELECT EmailAddr, MaxAllowedSMS, AllowedSMS FROM Users WHERE UID=@p0", u))
+
+        ' u (access 0) saves its own e-mail and password, keeping the units it has spent since login.
+        Dim own As New Site
+        own.Login(u, "pw1")
+        Q("UPDATE Users SET AllowedSMS=4 WHERE UID=@p0", u)
+        own.Get("frmUpdateUser.aspx")
+        own.Post(F("txtEmailAddr", "self@test.local", "txtPwd", "pw9", "txtPwdConf", "pw9"), "btnEdit")
+        Assert.Equal("self@test.local|pw9|4|0", Q("SELECT EmailAddr, PIN, AllowedSMS, Access FROM Users WHERE UID=@p0", u))
+        ' As an admin, u's own Access list is disabled.
+        Q("UPDATE Users SET Access=1 WHERE UID=@p0", u)
+        own.Login(u, "pw9")
+        own.Get("frmUpdateUser.aspx")
+        own.Post(F("dlUsers", u), target:="dlUsers")
+        Assert.Matches("<select [^>]*\$lstAccess""[^>]*disabled=""disabled""", own.Html)
     End Sub
 
     <Fact>
