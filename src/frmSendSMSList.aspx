@@ -6,6 +6,9 @@ function countChars(t) {
     var n = 160 - t.value.length;
     document.getElementById('<%= txtChar.ClientID %>').value = n < 0 ? (-n) + ' Characters Too Many!!!' : n + ' Characters Left...';
 }
+function listChosen(source, args) {
+    args.IsValid = document.getElementById('<%= lstRecip.ClientID %>').selectedIndex > 0;
+}
 </script>
 <h3>Send SMS to a Distribution List</h3>
 <asp:TextBox ID="txtUrl" runat="server" Visible="false" />
@@ -21,7 +24,7 @@ function countChars(t) {
             <asp:RadioButton ID="rbmaster" runat="server" GroupName="lsOwner" Text="Owner's lists" AutoPostBack="true" OnCheckedChanged="rbmaster_CheckedChanged" /><br />
             <asp:DropDownList ID="lstRecip" runat="server" AutoPostBack="true" OnSelectedIndexChanged="lstRecip_SelectedIndexChanged" />
             <asp:Button ID="btnDeleteList" runat="server" Text="Delete List" CausesValidation="false" />
-            <asp:CustomValidator ID="CustomValidator1" runat="server" ErrorMessage="Choose a list." Display="Dynamic" />
+            <asp:CustomValidator ID="CustomValidator1" runat="server" ErrorMessage="Choose a list." Display="Dynamic" ControlToValidate="lstRecip" ClientValidationFunction="listChosen" />
             <asp:Label ID="Label1" runat="server" Text="(one number a line, *.lst)" />
         </ContentTemplate></asp:UpdatePanel></td>
     </tr>
@@ -29,8 +32,8 @@ function countChars(t) {
         <td>List:</td>
         <td><asp:UpdatePanel ID="UpdatePanel4" runat="server"><ContentTemplate>
             <asp:TextBox ID="txtViewList" runat="server" TextMode="MultiLine" Rows="6" Columns="30" />
-            <asp:Button ID="btnView" runat="server" Text="View" CausesValidation="false" />
-            <asp:CustomValidator ID="CustomValidator3" runat="server" ErrorMessage="Choose a list to view." Display="Dynamic" />
+            <asp:Button ID="btnView" runat="server" Text="View" ValidationGroup="View" />
+            <asp:CustomValidator ID="CustomValidator3" runat="server" ErrorMessage="Choose a list to view." Display="Dynamic" ControlToValidate="lstRecip" ClientValidationFunction="listChosen" ValidationGroup="View" />
         </ContentTemplate></asp:UpdatePanel>
         <asp:UpdatePanel ID="UpdatePanel7" runat="server"><ContentTemplate>
             <asp:Button ID="btnSave" runat="server" Text="Save List" CausesValidation="false" />
