@@ -176,7 +176,7 @@ Partial Class PhGroups
                     nPg = Int(itemNum / (Int(dgrid1.PageSize))) + 1
                 End If
             Else
-                If itemNum <= dgrid1.PageSize Then
+                If itemNum < dgrid1.PageSize Then
                     nPg = 1
                 Else
                     nPg = Int(itemNum / dgrid1.PageSize) + 1

@@ -115,7 +115,7 @@ Public Class PhoneBookTests
     End Sub
 
     <Fact>
-    Public Sub Members_page_past_ten_and_an_edit_on_page_two_changes_that_member()
+    Public Sub Members_page_past_ten_and_edits_on_page_two_change_those_members_and_stay_there()
         Dim uid As String = Nothing
         Dim site As Site = LogIn(uid, "Family", 12)
         site.Get("frmPhGroups.aspx")
@@ -123,9 +123,12 @@ Public Class PhoneBookTests
         Assert.Contains(" M10 0840000010 Edit Delete < ", Grid(site))
         site.Post(Nothing, target:=Regex.Match(site.Html, "__doPostBack\(&#39;([^&]*)&#39;,&#39;&#39;\)"">&gt;").Groups(1).Value)
         Assert.Contains(" Name Number M11 0840000011 ", Grid(site))
+        site.Post(Nothing, target:="dgrid1$ctl02$Linkbutton5")
+        site.Post(F("txtNo", "Eleven", "txtName", "0848888888"), target:="lnkUpdate")
+        Assert.Contains(" Name Number Eleven 0848888888 Edit Delete M12 ", Grid(site))
         site.Post(Nothing, target:="dgrid1$ctl03$Linkbutton5")
         site.Post(F("txtNo", "Twelve", "txtName", "0849999999"), target:="lnkUpdate")
-        Assert.Equal("0849999999 Twelve", Members(uid, "Family")(11))
+        Assert.Equal({"0848888888 Eleven", "0849999999 Twelve"}, Members(uid, "Family").Skip(10))
     End Sub
 
     <Fact>
