@@ -48,15 +48,18 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub Access_4_gets_MenuSpec_without_the_credit_link()
+    Public Sub Access_4_gets_MenuSpec_without_the_credit_line_and_access_5_with_it()
         Dim uid As String = NewUser("h", 4, 50)
         Dim site As New Site
         site.Login(uid, "pw1")
         site.Get("Empty.aspx")
         Assert.Equal("View SMS History", site.Text("Hyp12"))
         Assert.DoesNotContain("_Hyp8""", site.Html)
-        Assert.DoesNotContain("_lblCredit1""", site.Html)
+        Assert.DoesNotContain("_lblCredit", site.Html)
         Assert.True(Enabled(site, "Hyp7"))
+        Dim site5 As New Site
+        site5.Login(NewUser("c", 5, 50), "pw1")
+        Assert.Contains("Credit: 50 units", Regex.Replace(site5.Html, "<[^>]*>", ""))
     End Sub
 
     <Fact>
