@@ -17,7 +17,7 @@
     <tr><td><asp:HyperLink ID="Hyp14" runat="server" NavigateUrl="~/frmServVoteAdmin.aspx">Voting Services</asp:HyperLink></td></tr>
     <tr><td><asp:HyperLink ID="Hyp15" runat="server" NavigateUrl="~/frmUploadGroup.aspx">Upload Group</asp:HyperLink></td></tr>
     <tr><td><asp:HyperLink ID="Hyp16" runat="server" NavigateUrl="~/frmUploadInd.aspx">Upload Individuals</asp:HyperLink></td></tr>
-    <tr><td><asp:HyperLink ID="Hyp17" runat="server" NavigateUrl="~/frmReportPrint.aspx">Print Report</asp:HyperLink></td></tr>
+    <tr><td><asp:HyperLink ID="Hyp17" runat="server" NavigateUrl="~/frmReportPrint.aspx?Period=NOT">Print Report</asp:HyperLink></td></tr>
     <tr><td><asp:HyperLink ID="Hyp18" runat="server" NavigateUrl="~/Empty.aspx">Home</asp:HyperLink></td></tr>
     <tr><td><asp:LinkButton ID="Link1" runat="server" CausesValidation="false">Log out</asp:LinkButton></td></tr>
 </table>

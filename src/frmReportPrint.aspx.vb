@@ -25,7 +25,7 @@ Public Class frmReportPrint
         If Not Page.IsPostBack Then
             DisplayGrid(CStr(Session("strSQL")))
             '' Put user code to initialize the page here
-            strTit = Request.QueryString("Title")
+            strTit = Session("Title")
             Me.lbTitle.Text = Server.HtmlEncode(strTit)
             Dim intC As Integer
 
@@ -37,7 +37,7 @@ Public Class frmReportPrint
             End If
 
             intC = Request.QueryString("C")
-            Me.txtTotal.Text = Request.QueryString("Tot")
+            Me.txtTotal.Text = Session("Total")
             If Len(Trim(Me.txtTotal.Text)) = 0 Then
                 Me.lbTotal.Visible = False
             Else

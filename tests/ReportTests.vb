@@ -76,6 +76,11 @@ Public Class ReportTests
         Return s
     End Function
 
+    ''' <summary>Follows the menu's Print Report link.</summary>
+    Private Shared Sub Print(site As Site)
+        site.Get(Regex.Match(site.Html, "id=""[^""]*_Hyp17""[^>]*href=""([^""]*)""").Groups(1).Value)
+    End Sub
+
     <Fact>
     Public Sub Each_report_lists_todays_rows_for_root_and_only_its_own_for_a_limited_user()
         Dim s As String = Seed()
@@ -202,9 +207,10 @@ Public Class ReportTests
             Assert.Contains("61" & s, Grid(site))
             Assert.DoesNotContain("62" & s, Grid(site))
             Assert.DoesNotContain("63" & s, Grid(site))
-            site.Get("frmReportPrint.aspx?Title=T" & s & "&Period=today&Tot=1")
-            Assert.Contains(">T" & s & "<", site.Html)
-            Assert.Contains(">Period: today<", site.Html)
+            Print(site)
+            Assert.Contains(">Records from " & c & " Period ", site.Html)
+            Assert.DoesNotContain("Period:", site.Html)
+            Assert.Contains("value=""1""", site.Html)
             Assert.Contains("61" & s, site.Html)
             Assert.DoesNotContain("62" & s, site.Html)
         Finally
@@ -225,6 +231,10 @@ Public Class ReportTests
             site.Post(Nothing, "btnExcel")
             Assert.StartsWith("<style>", site.Html)
             Assert.Contains("<td>red" & v & "</td><td>5</td>", site.Html)
+            site.Get("Empty.aspx")
+            Print(site)
+            Assert.Contains(">Records from Voting " & v & "<", site.Html)
+            Assert.Contains("value=""1""", site.Html)
         Finally
             Q("delete from votes where voteid = @p0", v)
             Q("delete from votesetup where voteid = @p0", v)
