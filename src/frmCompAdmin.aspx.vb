@@ -198,18 +198,19 @@ Public Class frmServCompAdmin
         Dim intKey, intIndex As Integer
         Dim strSQL, strID As String
         intIndex = e.Item.DataSetIndex
-        strID = dView.Table.Rows(intIndex).ItemArray(0)
-        strSQL = "Delete compsetup where id=" & strID
+        strID = CType(e.Item.FindControl("lbl1"), Label).Text
+        strSQL = "Delete compsetup where id=" & CInt(strID)
         dbCmds.DeleteQuery(ConfigurationManager.AppSettings("strConn"), strSQL)
 
         Try
             Dim numPagesOne, numPagesTwo As Integer
 
-            If intIndex <= Int(dgrid1.PageSize) Then
+            If intIndex < dgrid1.PageSize Then
                 numPagesOne = 1
             Else
                 numPagesTwo = intIndex Mod dgrid1.PageSize
-                If numPagesTwo = 0 Then
+                ' Only the last row alone on its page leaves that page empty.
+                If numPagesTwo = 0 And intIndex = dView.Count - 1 Then
                     numPagesOne = Int(intIndex / Int(dgrid1.PageSize))
                 Else
                     numPagesOne = Int(intIndex / Int(dgrid1.PageSize)) + 1
@@ -410,7 +411,7 @@ Done:
             Dim gvrow As New GridViewRow(0, -1, DataControlRowType.Header, DataControlRowState.Normal)
             Dim cell As New TableHeaderCell
             cell.HorizontalAlign = HorizontalAlign.Center
-            cell.Text = Session("Title")
+            cell.Text = Server.HtmlEncode(Session("Title"))
             gvrow.Controls.Add(cell)
 
             CType(dgReport.Controls(0), Table).Rows.AddAt(0, gvrow)
@@ -432,7 +433,11 @@ Done:
 
     Private Sub dgReport_PageIndexChanging(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewPageEventArgs) Handles dgReport.PageIndexChanging
         dgReport.PageIndex = e.NewPageIndex
-        DisplayGrid(Session("strSQL"))
+        If Session("Random") = 1 Then
+            BindData()
+        Else
+            DisplayGrid(Session("strSQL"))
+        End If
     End Sub
 
     Private Sub Ch1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ch1.CheckedChanged
@@ -448,7 +453,11 @@ Done:
         Dim Randomvalue As Long = 0
         Dim counter As Integer
         Dim flag As Boolean = False
-        Dim N As Integer = Convert.ToInt32(txtN.Text)
+        Dim N As Integer
+        If Not Integer.TryParse(Trim(txtN.Text), N) OrElse N < 1 Then
+            lblError1.Text = "Enter the number of records to select."
+            Exit Sub
+        End If
         Dim repeated(N - 1) As Integer
         Dim i As Integer = 0
         lblError.Text = ""

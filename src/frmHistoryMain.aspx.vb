@@ -419,7 +419,7 @@ Partial Class frmHistoryMain
                     End If
                 Else
                     'activator can see all transactions
-                    ex = "select TransferFrom as TranFrom, TransferTo as TranFrom, TransferedUnits as Units,DateOfTransfer as Date, Interface, id as Ref "
+                    ex = "select TransferFrom as TranFrom, TransferTo as TranTo, TransferedUnits as Units,DateOfTransfer as Date, Interface, id as Ref "
                     ex = ex & " from transferhistory " & field
                     ex = ex & " order by  dateoftransfer DESC "
 
@@ -778,11 +778,15 @@ Partial Class frmHistoryMain
         Dim i As Integer
         Dim flag As Boolean = False
 
-        Dim MAX As Integer = Convert.ToInt32(txtN.Text)
-        Dim Numbers(MAX - 1) As Integer
+        Dim MAX As Integer
         Dim Counter As Integer = 0
         lblError.Text = ""
         lbInfo.Text = ""
+        If Not Integer.TryParse(Trim(txtN.Text), MAX) OrElse MAX < 1 Then
+            lblError.Text = "Enter the number of random records."
+            Return
+        End If
+        Dim Numbers(MAX - 1) As Integer
         btnAdd.Visible = False
         Session("Order") = "DESC"
 
@@ -798,6 +802,9 @@ Partial Class frmHistoryMain
         ' Total.
         Session("Random") = 1 'multiple report in 1:off
 
+        ' The title's range is the one on the page, as the report had it.
+        strFrom = DirectCast(UpdatePanel6.FindControl("CtrlFrom"), ctrlCalendar).GetDate().ToString + " " + lstH.SelectedValue + ":" + lstM.SelectedValue
+        strTo = DirectCast(UpdatePanel7.FindControl("CtrlTo"), ctrlCalendar).GetDate().ToString + " " + lstHT.SelectedValue + ":" + lstMT.SelectedValue
         BuildTitle()
 
         ds = CType(Session("GridView"), DataSet)
@@ -884,7 +891,7 @@ Partial Class frmHistoryMain
         Dim filepath As String = fullpath + "ServiceNum.txt"
         Dim deleteDirectory As New DirectoryInfo(fullpath)
         ' Creates the per-user folder if it is missing. The file may still be absent, in which
-        ' case dl stays empty and the message goes to the console, not the page.
+        ' case dl stays empty and lblErr says so.
         If Not deleteDirectory.Exists Then
             deleteDirectory.Create()
         End If
@@ -897,13 +904,13 @@ Partial Class frmHistoryMain
             Using sr As StreamReader = New StreamReader(filepath)
                 Do
                     line = sr.ReadLine()
-                    dl.Items.Add(line)
+                    If line IsNot Nothing Then dl.Items.Add(line)
                 Loop Until line Is Nothing
                 sr.Close()
             End Using
         Catch e As Exception
-            Console.WriteLine("The file could not be read:")
-            Console.WriteLine(e.Message)
+            lblErr.Visible = True
+            lblErr.Text = "The file could not be read: " & e.Message
         End Try
 
     End Sub

@@ -37,7 +37,8 @@ Public Class frmReportPrint
             End If
 
             intC = Request.QueryString("C")
-            Me.txtTotal.Text = Session("Total")
+            ' A total that the report query returned itself is kept.
+            If Len(Trim(Me.txtTotal.Text)) = 0 Then Me.txtTotal.Text = Session("Total")
             If Len(Trim(Me.txtTotal.Text)) = 0 Then
                 Me.lbTotal.Visible = False
             Else

@@ -212,15 +212,16 @@ Public Class frmServVoteAdmin
 
         Dim nRowIndex As Integer = e.Item.DataSetIndex
 
-        strID = dView.Table.Rows(nRowIndex).ItemArray(0)
-        strSQL = "Delete votesetup where id=" + strID
+        strID = CType(e.Item.FindControl("lbl1"), Label).Text
+        strSQL = "Delete votesetup where id=" & CInt(strID)
         dbCmds.DeleteQuery(System.Configuration.ConfigurationManager.AppSettings("strConn"), strSQL)
         Try
-            If nRowIndex <= Int(dgrid1.PageSize) Then
+            If nRowIndex < dgrid1.PageSize Then
                 nPageNo = 1
             Else
                 Dim remainder As Integer = nRowIndex Mod dgrid1.PageSize
-                If remainder = 0 Then
+                ' Only the last row alone on its page leaves that page empty.
+                If remainder = 0 And nRowIndex = dView.Count - 1 Then
                     nPageNo = Int(nRowIndex / Int(dgrid1.PageSize))
                 Else
                     nPageNo = Int(nRowIndex / Int(dgrid1.PageSize)) + 1
@@ -354,7 +355,7 @@ Public Class frmServVoteAdmin
 
             Dim headerCell As New TableHeaderCell()
             headerCell.HorizontalAlign = HorizontalAlign.Center
-            headerCell.Text = CType(Session("Title"), String)
+            headerCell.Text = Server.HtmlEncode(CType(Session("Title"), String))
 
             grdView.Controls.Add(headerCell)
             DirectCast(dgReport.Controls(0), Table).Rows.AddAt(0, grdView)

@@ -94,6 +94,7 @@ Public Class ReportTests
                 ' Root's range is the seeded minute alone.
                 If who = "sa" Then Report(site, Reports(i), "lstH", t(0), "lstM", t(1), "lstHT", t(0), "lstMT", t(1), "dl", "L" & s) Else Report(site, Reports(i))
                 Assert.Contains(marks(2 * i), Grid(site))
+                If i = 1 AndAlso who = "sa" Then Assert.Contains("Sort$TranTo", Grid(site))
                 If who = "sa" AndAlso i <> 3 Then Assert.Contains(marks(2 * i + 1), Grid(site)) Else Assert.DoesNotContain(marks(2 * i + 1), Grid(site))
             Next
         Next
@@ -155,6 +156,8 @@ Public Class ReportTests
         site.Post(F("txtN", "3"), "btnRandom")
         Assert.Equal(3, Distinct(Grid(site), "p\d\d" & s))
         Assert.Contains("Total: 3", Grid(site))
+        site.Post(F("txtN", ""), "btnRandom")
+        Assert.Equal("Enter the number of random records.", site.Text("lblError"))
     End Sub
 
     <Fact>
@@ -172,7 +175,9 @@ Public Class ReportTests
     <InlineData("frmCompAdmin.aspx", "compsetup", "compname")>
     <InlineData("frmServVoteAdmin.aspx", "votesetup", "voteid")>
     Public Sub Root_adds_edits_and_deletes_a_service(page As String, table As String, col As String)
-        Dim n As String = "N" & Stamp()
+        Dim n As String = "N" & Stamp(), m As String = "M" & Stamp()
+        ' m, listed before n, is edited elsewhere while the page shows n: the next query lists it after n.
+        Q("insert into " & table & " (uid, " & col & ", begint, endt, smsreply) values ('sa', @p0, 'x', 'y', 'r')", m)
         Dim site As Site = Open("sa", page)
         site.Post(Nothing, target:="lbtnAddNew")
         site.Post(F("txt0", "sa", "txt1", n, "txt2", "01-Dec-2026 00:00", "txt3", "31-Dec-2026 23:00", "txt4", "Thanks", "txt5", "y"), target:=Link(site, "Update"))
@@ -180,14 +185,17 @@ Public Class ReportTests
         site.Post(Nothing, target:=Link(site, "Edit", n))
         site.Post(F("txt1", n & "e"), target:=Link(site, "Update"))
         Assert.Equal(1, Rows(table, col, n & "e"))
+        Q("update " & table & " set smsreply = 'r2' where " & col & " = @p0", m)
         site.Post(Nothing, target:=Link(site, "Delete", n & "e"))
         Assert.Equal(0, Rows(table, col, n & "e"))
+        Assert.Equal(1, Rows(table, col, m))
+        Q("delete from " & table & " where " & col & " = @p0", m)
     End Sub
 
     <Fact>
     Public Sub Competition_report_selects_by_name_date_and_answer_picks_at_random_exports_and_prints()
         Dim s As String = Stamp()
-        Dim c As String = "C" & s
+        Dim c As String = "C" & s & " Q&A"
         Q("insert into compsetup (uid, compname, begint, endt, smsreply, sendref) values ('sa', @p0, 'x', 'y', 'r', 'n')", c)
         For Each row As Object() In {New Object() {"61", "A", 0}, New Object() {"62", "B", 0}, New Object() {"63", "A", -8}}
             Q("insert into competition (compname, msisdn, answer, dt) values (@p0, @p1, @p2, @p3)", c, row(0) & s, row(1), DateTime.Now.AddMonths(row(2)))
@@ -195,6 +203,7 @@ Public Class ReportTests
         Try
             Dim site As Site = Open("sa", "frmCompAdmin.aspx")
             site.Post(F("dList1", c), "btnSelect")
+            Assert.Contains(">Records from C" & s & " Q&amp;A<", Grid(site))
             Assert.Contains("Total: 3", Grid(site))
             site.Post(F("txtN", "2"), "btnRandom")
             Assert.Equal(2, Distinct(Grid(site), "6[123]" & s))
@@ -208,7 +217,7 @@ Public Class ReportTests
             Assert.DoesNotContain("62" & s, Grid(site))
             Assert.DoesNotContain("63" & s, Grid(site))
             Print(site)
-            Assert.Contains(">Records from " & c & " Period ", site.Html)
+            Assert.Contains(">Records from C" & s & " Q&amp;A Period ", site.Html)
             Assert.DoesNotContain("Period:", site.Html)
             Assert.Contains("value=""1""", site.Html)
             Assert.Contains("61" & s, site.Html)
@@ -220,20 +229,44 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub Competition_random_pick_wants_a_count_and_keeps_its_rows_on_the_next_page()
+        Dim c As String = "R" & Stamp()
+        Q("insert into compsetup (uid, compname, begint, endt, smsreply, sendref) values ('sa', @p0, 'x', 'y', 'r', 'n')", c)
+        For i As Integer = 1 To 12
+            Q("insert into competition (compname, msisdn, answer, dt) values (@p0, @p1, 'A', @p2)", c, "6" & i.ToString("00") & c, DateTime.Now)
+        Next
+        Try
+            Dim site As Site = Open("sa", "frmCompAdmin.aspx")
+            site.Post(F("dList1", c), "btnSelect")
+            site.Post(F("txtN", ""), "btnRandom")
+            Assert.Equal("Enter the number of records to select.", site.Text("lblError1"))
+            site.Post(F("txtN", "11"), "btnRandom")
+            site.Post(F("__EVENTARGUMENT", "Page$2"), target:="dgReport")
+            Assert.Equal(1, Distinct(Grid(site), "6\d\d" & c))
+            Assert.Contains("Total: 11", Grid(site))
+        Finally
+            Q("delete from competition where compname = @p0", c)
+            Q("delete from compsetup where compname = @p0", c)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Vote_report_selects_by_name_and_exports()
-        Dim v As String = "V" & Stamp()
+        Dim v As String = "V" & Stamp() & "&"
         Q("insert into votesetup (uid, voteid, begint, endt, smsreply, replyifnotinlist) values ('sa', @p0, 'x', 'y', 'r', 'n')", v)
         Q("insert into votes (voteid, name, cnt) values (@p0, @p1, 5)", v, "red" & v)
         Try
             Dim site As Site = Open("sa", "frmServVoteAdmin.aspx")
+            Dim e As String = v.Replace("&", "&amp;")
             site.Post(F("dList1", v), "btnSelect")
-            Assert.Contains("red" & v, Grid(site))
+            Assert.Contains(">Records from Voting " & e & "<", Grid(site))
+            Assert.Contains("red" & e, Grid(site))
             site.Post(Nothing, "btnExcel")
             Assert.StartsWith("<style>", site.Html)
-            Assert.Contains("<td>red" & v & "</td><td>5</td>", site.Html)
+            Assert.Contains("<td>red" & e & "</td><td>5</td>", site.Html)
             site.Get("Empty.aspx")
             Print(site)
-            Assert.Contains(">Records from Voting " & v & "<", site.Html)
+            Assert.Contains(">Records from Voting " & e & "<", site.Html)
             Assert.Contains("value=""1""", site.Html)
         Finally
             Q("delete from votes where voteid = @p0", v)
