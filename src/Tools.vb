@@ -5,8 +5,8 @@ Public Class Tools
     ''' <summary>
     ''' Each "Debit" entry reads "debit-prefixes" and is split at its last '-'. For example,
     ''' "5-091,092" gives "5" and "091,092". Reading stops at the first empty entry, such as the one
-    ''' after a trailing ';'. An entry without a '-' after its first character leaves its slot
-    ''' unset.
+    ''' after a trailing ';', or at the end of the setting. An entry without a '-' after its first
+    ''' character leaves its slot unset.
     ''' </summary>
     Public Shared Function HelpDebits(ByRef arrDebit As String(), ByRef arrPrefix As String() ) As Boolean
 
@@ -14,7 +14,7 @@ Public Class Tools
         dim lstrDirt as string =System.configuration.ConfigurationManager.AppSettings("Debit")
         Dim strs As Array = split(lstrDirt, ";" )
         intIndex = 0
-        Do While strs(intIndex) <> ""
+        Do While intIndex < strs.Length AndAlso strs(intIndex) <> ""
             Dim sss as integer = strs(intIndex).LastIndexOf("-")
             If sss > 0 then
                  arrDebit(intIndex)= strs(intIndex).Substring(0,sss)

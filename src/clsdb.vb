@@ -31,9 +31,12 @@ Public Class UserDetails
 End Class
 
 Public Class dbUserAdmin
-    Public Shared Function DebitAccount(ByVal UserID As String, ByRef debits As Int32, ByRef cntSMS As Int32, ByRef par As Int32) As Int32
-        Dim cn As New SqlConnection(System.Configuration.ConfigurationManager.AppSettings("strConn"))
-        Dim cmd As New SqlCommand("CreditAcc", cn)
+    ''' <summary>
+    ''' Runs CreditAcc on its own connection, or inside the caller's transaction when one is given.
+    ''' </summary>
+    Public Shared Function DebitAccount(ByVal UserID As String, ByRef debits As Int32, ByRef cntSMS As Int32, ByRef par As Int32, Optional ByVal trans As SqlTransaction = Nothing) As Int32
+        Dim cn As SqlConnection = If(trans Is Nothing, New SqlConnection(System.Configuration.ConfigurationManager.AppSettings("strConn")), trans.Connection)
+        Dim cmd As New SqlCommand("CreditAcc", cn, trans)
         cmd.CommandType = CommandType.StoredProcedure
 
         Dim pmUserId As New SqlParameter("@UserId", SqlDbType.VarChar, 16)
@@ -78,7 +81,7 @@ Public Class dbUserAdmin
         Catch ex As Exception
             Throw ex
         Finally
-            If cn.State = Data.ConnectionState.Open Then
+            If cn.State = Data.ConnectionState.Open And trans Is Nothing Then
                 cn.Close()
             End If
         End Try
@@ -202,8 +205,9 @@ Public Class dbUserAdmin
 
 
     ''' <summary>
-    ''' Debits the owner for the new user's starting allowance before inserting anything. A negative
-    ''' credit returns False and creates no user. Ref is set only when AllowedSMS is above zero.
+    ''' Debits the owner for the new user's starting allowance in the same transaction as the
+    ''' inserts. A negative credit returns False and creates no user. Ref is set only when AllowedSMS
+    ''' is above zero.
     ''' </summary>
     Public Shared Function AddUser(ByVal myUser As UserDetails, ByVal OwnerID As String, ByRef credit As Integer, ByRef Ref As Integer) As Boolean
 
@@ -219,10 +223,10 @@ Public Class dbUserAdmin
 
             cnt = myUser.AllowedSMS
             If cnt > 0 Then
-                credit = DebitAccount(OwnerID, cnt, 0, par)
+                credit = DebitAccount(OwnerID, cnt, 0, par, transaction)
                 If credit < 0 Then
-                    ' No writes have been made under the transaction yet, and closing the
-                    ' connection in Finally ends it uncommitted.
+                    ' CreditAcc changed nothing, and closing the connection in Finally ends the
+                    ' transaction uncommitted.
                     Return False
                 End If
             End If
@@ -244,7 +248,7 @@ Public Class dbUserAdmin
             transaction.Commit()
             Return True
         Catch ex As Exception
-            ' Undoes both the history row and the user row written under this transaction.
+            ' Undoes the debit, the history row and the user row written under this transaction.
             transaction.Rollback()
             Throw ex
         Finally
@@ -265,7 +269,7 @@ Public Class dbUserAdmin
             Dim cnt As Integer
 
             cnt = myUser.AllowedSMS
-            credit = DebitAccount(OwnerID, cnt, 0, par)
+            credit = DebitAccount(OwnerID, cnt, 0, par, transaction)
             If credit < 0 Then
                 Return False
             End If
@@ -275,8 +279,8 @@ Public Class dbUserAdmin
             SQLCmd2 = BuildSQL.InsertUnitHistory(myUser, 0)
             SQLCmd2.Connection = cn
             SQLCmd2.Transaction = transaction
-            ' The credit and its history row share the transaction, so they commit or roll back
-            ' together.
+            ' The debit, the credit and its history row share the transaction, so they commit or
+            ' roll back together.
             SQLCmd.ExecuteNonQuery()
             SQLCmd2.ExecuteNonQuery()
             Ref = SQLCmd2.Parameters("@RefNumb").Value
@@ -425,7 +429,7 @@ Public Class dbUserAdmin
             cnt = myUser.AllowedSMS
             If cnt > 0 Then
                 par = 2
-                credit = DebitAccount(ownerID, cnt, 0, par)
+                credit = DebitAccount(ownerID, cnt, 0, par, transaction)
                 If cn.State = Data.ConnectionState.Closed Then
                     cn.Open()
                 End If

@@ -83,6 +83,9 @@ Partial Public Class frmContactUs
             lblInfo.Text = "Your E-mail has been sent."
         Catch objException As Exception
             lblError.Text = objException.Message
+        Finally
+            Mailmsg.Dispose()
+            smtpSubmit.Dispose()
         End Try
 
     End Sub

@@ -82,7 +82,7 @@ Public Class frmCreditAcc
         Dim cn As New SqlConnection(AppSettings.Item("strConn"))
         cn.Open()
         Dim ud As New UserDetails
-        dt = Format(Now, "dd-MMM-yyyy hh:mm")
+        dt = Format(Now, "dd-MMM-yyyy HH:mm")
         Dim msg, owner As String
         Dim uid As Integer
         Dim trans As SqlTransaction
@@ -99,7 +99,7 @@ Public Class frmCreditAcc
             owner = dlUsers.SelectedItem.Text
             Try
                 uid = 1
-                Me.credit = dbUserAdmin.DebitAccount(owner, units, 0, uid)
+                Me.credit = dbUserAdmin.DebitAccount(owner, units, 0, uid, trans)
                 cmd1 = BuildSQL.CreditUser(ud)
                 ud.UID = Session("UserID")
                 ud.Owner = dlUsers.SelectedItem.Text
@@ -117,6 +117,7 @@ Public Class frmCreditAcc
             Catch ex
                 trans.Rollback()
                 lblError.Text = ex.Message
+                Exit Sub
             Finally
                 cn.Close()
             End Try
@@ -136,6 +137,8 @@ Public Class frmCreditAcc
                 txtRef.Text = uid
             Catch ex
                 lblError.Text = ex.Message
+                cn.Close()
+                Exit Sub
             End Try
         End If
         cn.Close()

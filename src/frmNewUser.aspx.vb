@@ -191,8 +191,8 @@ Public Class frmNewUser
             End If
 
             User.Access = lstAccess.SelectedIndex
-            User.LastModified = Format(Now, "dd-MMM-yyyy hh:mm")
-            User.Registered = Format(Now, "dd-MMM-yyyy hh:mm")
+            User.LastModified = Format(Now, "dd-MMM-yyyy HH:mm")
+            User.Registered = Format(Now, "dd-MMM-yyyy HH:mm")
             If chNot.Checked = True Then
                 User.SendNotification = "yes"
                 User.NotifMSISDN = Trim(txtMSISDN.Text)

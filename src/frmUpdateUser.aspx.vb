@@ -165,6 +165,10 @@ Public Class frmUpdateUser
             myUser.PIN = Trim(txtPwd.Text)
         End If
 
+        If Not IsNumeric(Trim(txtCredits.Text)) Or Not IsNumeric(Trim(txtMaxAllowed.Text)) Then
+            lblError.Text = "Credits and Max Allowed must be numeric"
+            Exit Sub
+        End If
         myUser.EmailAddr = Trim(txtEmailAddr.Text)
         myUser.SourceAddr = Trim(txtSrcAddr.Text)
         myUser.SMOrigName = Trim(txtSMOrigAddr.Text)
@@ -342,7 +346,7 @@ Public Class frmUpdateUser
         myStr = myStr & "From=" & userID & "&"
         myStr = myStr & "Amount=" & user.AllowedSMS & "&"
         myStr = myStr & "Ref=" & ref & "&"
-        myStr = myStr & "dt=" & Format(Now, "dd-MMM-yyyy hh:mm")
+        myStr = myStr & "dt=" & Format(Now, "dd-MMM-yyyy HH:mm")
         Response.Redirect(myStr)
     End Sub
 
@@ -474,7 +478,7 @@ Public Class frmUpdateUser
         Dim file As New System.IO.StreamWriter(path)
 
         Try
-            file.WriteLine(txtnum.Text)
+            file.Write(txtnum.Text)
         Catch e As Exception
 
             Console.WriteLine("The file could not be read:")
@@ -528,7 +532,7 @@ Public Class frmUpdateUser
             Using sr As New StreamReader(path)
                 Do
                     line = sr.ReadLine()
-                    file = file & line & vbNewLine
+                    If line IsNot Nothing Then file = file & line & vbNewLine
 
                 Loop Until line Is Nothing
                 sr.Close()

@@ -45,6 +45,7 @@ Public Class DbTests
         Dim dup As New UserDetails With {.UID = nu.UID, .Owner = o, .AllowedSMS = 1}
         Assert.ThrowsAny(Of Exception)(Function() dbUserAdmin.AddUser(dup, o, credit, ref))
         Assert.Equal("1", Q("SELECT COUNT(*) FROM TransferHistory WHERE TransferTo=@p0", nu.UID))
+        Assert.Equal(40, Units(o))
 
         Dim t As New UserDetails With {.UID = nu.UID, .Owner = o, .AllowedSMS = 15}
         ref = 1
@@ -52,6 +53,12 @@ Public Class DbTests
         Assert.Equal(o & "|" & nu.UID & "|15", History(ref))
         Assert.Equal(75, Units(nu.UID))
         Assert.Equal(credit, Units(o))
+
+        ' A history row that can't be written (a UID longer than the column) undoes the debit too.
+        Dim before As Integer = Units(o)
+        Dim bad As New UserDetails With {.UID = nu.UID & "-too-long", .Owner = o, .AllowedSMS = 5}
+        Assert.ThrowsAny(Of Exception)(Function() dbUserAdmin.TransferUnits(bad, o, credit, ref))
+        Assert.Equal(before, Units(o))
 
         t.AllowedSMS = credit + 1
         ref = 1 ' TransferUnits takes CreditAcc's par in Ref

@@ -14,6 +14,24 @@ Public Class ToolsTests
         Tools.HelpDebits(debits, prefixes)
         Assert.Equal(New String() {"2", "1", Nothing}, debits.Take(3).ToArray())
         Assert.Equal(New String() {"091,092", "", Nothing}, prefixes.Take(3).ToArray())
+        ' With no trailing ';' reading stops at the end of the setting: a domain of its own reads
+        ' a config file that holds "3-093".
+        Dim cfg As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(cfg, "<configuration><appSettings><add key=""Debit"" value=""3-093""/></appSettings></configuration>")
+        Dim domain As AppDomain = AppDomain.CreateDomain("Debit", Nothing, New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, .ConfigurationFile = cfg})
+        Try
+            domain.DoCallBack(AddressOf HelpDebitsHere)
+            Assert.Equal("3 093", domain.GetData("read"))
+        Finally
+            AppDomain.Unload(domain)
+            IO.File.Delete(cfg)
+        End Try
+    End Sub
+
+    Private Shared Sub HelpDebitsHere()
+        Dim debits(5) As String, prefixes(5) As String
+        Tools.HelpDebits(debits, prefixes)
+        AppDomain.CurrentDomain.SetData("read", debits(0) & " " & prefixes(0))
     End Sub
 
     <Theory>

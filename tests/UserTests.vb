@@ -29,6 +29,8 @@ Public Class UserTests
         Assert.Equal(before - 50, Units("sa"))
         Assert.Equal("sa|" & u & "|50", History(Ref(s, 2)))
         Assert.Equal("50|2|sa", Q("SELECT AllowedSMS, Access, Owner FROM Users WHERE UID=@p0", u))
+        Dim registered As Date = DateTime.ParseExact(Q("SELECT Registered FROM Users WHERE UID=@p0", u), "dd-MMM-yyyy HH:mm", Globalization.CultureInfo.InvariantCulture)
+        Assert.InRange(registered, DateTime.Now.AddMinutes(-2), DateTime.Now)
         Assert.Equal("1234", File.ReadAllText(VarPath("lists/" & u & "/ServiceNum.txt")).Trim())
     End Sub
 
