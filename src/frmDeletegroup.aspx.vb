@@ -39,7 +39,7 @@ Public Class frmDeletegroup
         Try
             cc1 = ds.Tables(0).Rows.Count - 1
             For i = 0 To cc1
-                If ds.Tables(0).Rows(i).Item("group") = grp Or ds.Tables(0).Rows(i).Item("group") = "" Then
+                If ds.Tables(0).Rows(i).Item("group") = grp Then
                     ds.Tables(0).Rows(i).Delete()
                     Exit For
                 End If

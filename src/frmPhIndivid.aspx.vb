@@ -153,7 +153,7 @@ Partial Public Class frmPhIndivid
 
             Else
 
-                If Indx <= dgrid1.PageSize Then
+                If Indx < dgrid1.PageSize Then
                     r = 1
                 Else
                     r = Int(Indx / dgrid1.PageSize) + 1
@@ -177,6 +177,7 @@ Partial Public Class frmPhIndivid
             ' replaces the file contents.
             xmlCmd.WriteData(Session("UserID"), myDS)
 
+            dgrid1.CurrentPageIndex = r - 1
             dgrid1.EditItemIndex = -1
 
             ReloadGrid()

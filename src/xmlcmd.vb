@@ -41,7 +41,7 @@ Public Class xmlCmd
             Dim Fname as string = lstrPath + UserId + ".xml"
             flDs.WriteXml(Fname)
         Catch ex As Exception
-            Throw ex
+            Throw
         End Try
     End Sub
 
@@ -144,9 +144,10 @@ Public Class xmlCmd
             Throw ErrorObj
         Finally
             xrd.Close
-            System.IO.File.Delete (flname)
-            WriteData(UserId, fls)
         End Try
+        ' Only a file read to its end is taken into the phone book.
+        System.IO.File.Delete (flname)
+        WriteData(UserId, fls)
     End Sub
 
 End Class

@@ -177,13 +177,19 @@ Public Class PhoneBookTests
     Public Sub Deleting_a_group_with_its_members_drops_them_and_cancel_drops_nothing()
         Dim uid As String = Nothing
         Dim site As Site = LogIn(uid, "Work", 2)
+        ' A group row with a blank name ahead of Work stays.
+        Dim ds As DataSet = Book(uid)
+        Dim blank As DataRow = ds.Tables(0).NewRow()
+        blank("group") = ""
+        ds.Tables(0).Rows.InsertAt(blank, 0)
+        ds.WriteXml(BookFile(uid))
         site.Get("frmDeleteGroup.aspx?Gr=Work")
         site.Post(Nothing, "btnCancel")
         Assert.EndsWith("/frmPhGroups.aspx", site.Url)
         Assert.Equal(2, Members(uid, "Work").Length)
         site.Get("frmDeleteGroup.aspx?Gr=Work")
         site.Post(F("members", "RBtn1"), "btnDelete")
-        Assert.Empty(Groups(uid))
+        Assert.Equal({""}, Groups(uid))
         Assert.Empty(Book(uid).Tables(1).Rows)
     End Sub
 
@@ -202,6 +208,20 @@ Public Class PhoneBookTests
         site.Post(Nothing, target:="dgrid1$ctl03$lnkDelGroup")
         Assert.Contains(" Eva 0851111111 ", Grid(site))
         Assert.Equal({"0851111111 Eva"}, Members(uid, ""))
+    End Sub
+
+    <Fact>
+    Public Sub Clearing_the_only_individual_on_page_two_deletes_it_and_shows_page_one()
+        Dim uid As String = Nothing
+        Dim site As Site = LogIn(uid, "", 11)
+        site.Get("frmPhIndivid.aspx")
+        site.Post(Nothing, target:=Regex.Match(site.Html, "__doPostBack\(&#39;([^&]*)&#39;,&#39;&#39;\)"">&gt;").Groups(1).Value)
+        Assert.Contains(" M11 0840000011 ", Grid(site))
+        site.Post(Nothing, target:="dgrid1$ctl02$Linkbutton5")
+        site.Post(F("txtNo", "", "txtName", ""), target:="Linkbutton8")
+        Assert.Equal("", site.Text("lblError"))
+        Assert.Contains(" M10 0840000010 ", Grid(site))
+        Assert.Equal(10, Members(uid, "").Length)
     End Sub
 
     <Fact>
