@@ -96,7 +96,13 @@ Public Class frmSendSMSGroup
             amount = CInt(txtCnt.Text)
             credit = dbUserAdmin.DebitAccount(UserId, debits, amount, res)
             Session("Cr") = credit
-            CreateFile(debits)
+            Try
+                CreateFile(CInt(txtCnt.Text))
+            Catch
+                ' No spool file, no send: the units go back.
+                If res = 0 Then Session("Cr") = dbUserAdmin.DebitAccount(UserId, debits, 0, 2)
+                Throw
+            End Try
             OpenWindow(CInt(txtCnt.Text), debits)
         Catch eX As Exception
             lblError.Text = eX.Message
@@ -218,6 +224,7 @@ Public Class frmSendSMSGroup
             sw.Close()
         Catch eX As Exception
             lblError.Text = eX.Message
+            Throw
         End Try
 
     End Sub

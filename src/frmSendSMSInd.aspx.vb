@@ -68,16 +68,23 @@ Partial Public Class frmSendSMSInd
                 'Check for specified date
                 Dim ctrlSched As ctrlCalendar
                 ctrlSched = CType(UpdatePanel6.FindControl("CtrlSched"), ctrlCalendar)
-                If ctrlSched.GetDate = "" Then
+                Try
+                    If ctrlSched.GetDate = "" Then
 
-                    Dim messageData As String
-                    messageData = "SUB:" & txtRec.Text & "," + Session("SourceAddr") + "," + Session("UserID") + "," + Left(strMsg, 160) + ";"
+                        Dim messageData As String
+                        messageData = "SUB:" & txtRec.Text & "," + Session("SourceAddr") + "," + Session("UserID") + "," + Left(strMsg, 160) + ";"
 
-                    queue.sendq("txt", messageData)
-                Else
-                    CreateFile(cnt)
+                        queue.sendq("txt", messageData)
+                    Else
+                        ' One recipient.
+                        CreateFile(1)
 
-                End If
+                    End If
+                Catch
+                    ' Nothing was queued or spooled: the units go back.
+                    Session("Cr") = CStr(dbUserAdmin.DebitAccount(UserId, cnt, 0, 2))
+                    Throw
+                End Try
 
                 OpenWindow(cnt)
                 Return  'this is to get out of the calling procedure
@@ -135,6 +142,7 @@ Partial Public Class frmSendSMSInd
             Wr.Close()
         Catch ex As Exception
             lblError.Text = ex.Message
+            Throw
         End Try
     End Sub
 

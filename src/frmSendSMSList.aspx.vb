@@ -83,7 +83,13 @@ Partial Public Class frmSendSMSList
             amount = CType(txtCnt.Text, Integer)
             credit = dbUserAdmin.DebitAccount(UserId, debits, amount, res)
             Session("Cr") = credit
-            CreateFile(debits)
+            Try
+                CreateFile(CInt(txtCnt.Text))
+            Catch
+                ' No spool file, no send: the units go back.
+                If res = 0 Then Session("Cr") = dbUserAdmin.DebitAccount(UserId, debits, 0, 2)
+                Throw
+            End Try
             OpenWindow(CInt(txtCnt.Text), debits)
         Catch Ex As Exception
             lblError.Text = Ex.Message()
@@ -158,6 +164,7 @@ Partial Public Class frmSendSMSList
 
         Catch Ex As Exception
             lblError.Text = Ex.Message()
+            Throw
         End Try
     End Sub
 
@@ -371,8 +378,7 @@ Partial Public Class frmSendSMSList
 
 
         Catch Ex As Exception
-            Console.WriteLine("The file could not be read:")
-            Console.WriteLine(Ex.Message)
+            lblError.Text = "The file could not be read: " & Ex.Message
         End Try
     End Sub
     Protected Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click

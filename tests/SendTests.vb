@@ -80,7 +80,7 @@ Public Class SendTests
         site.Get("frmSendSMSGroup.aspx")
         SendSaved(site, New Dictionary(Of String, String) From {{"lstRecip", "vc R&D"}})
         Assert.Equal(15, Units(uid))
-        Assert.EndsWith("MSG:hi all" & vbLf & "0911111111" & vbLf & "0922222222" & vbLf & "0443333333" & vbLf, Spool(uid))
+        Assert.EndsWith("RCR:3" & vbLf & "MSG:hi all" & vbLf & "0911111111" & vbLf & "0922222222" & vbLf & "0443333333" & vbLf, Spool(uid))
         Assert.Contains("frmRef1.aspx?C=3&To=vc+R%26D&", site.Url)
         Assert.Equal("vc R&D", site.Text("lb1"))
         Assert.Contains("&cnt=3&debits=5&", site.Url)
@@ -98,10 +98,40 @@ Public Class SendTests
         SendSaved(site, New Dictionary(Of String, String) From {{"lstRecip", "four.lst"}})
         Assert.Equal(15, Units(uid))
         Dim text As String = Spool(uid)
-        Assert.Contains("MSG:hi all" & vbLf & "LST:", text)
+        Assert.Contains("RCR:4" & vbLf & "SAD:SRC6" & vbLf & "MSG:hi all" & vbLf & "LST:", text)
         Assert.EndsWith(uid & "\four.lst" & vbLf, text)
         Assert.Contains("frmRef1.aspx?C=4&To=four.lst&", site.Url)
         Assert.Contains("&cnt=4&debits=5&", site.Url)
+    End Sub
+
+    <Fact>
+    Public Sub A_send_whose_spool_file_cannot_be_written_shows_the_error_and_keeps_the_units()
+        Dim site As Site = Nothing
+        Dim uid As String = NewUser(20, 5, site)
+        PhoneBook(uid, "hi all", "0441111111")
+        Directory.CreateDirectory(Path.Combine(Var, "lists", uid))
+        File.WriteAllText(Path.Combine(Var, "lists", uid, "one.lst"), "0442222222" & vbLf)
+        ' A folder where each spool file of the next minute would go.
+        Dim blocked As String() = Enumerable.Range(-2, 62).Select(Function(i) Path.Combine(Var, "spool", uid & "_" & DateTime.Now.AddSeconds(i).ToString("yyMMddHHmmss") & ".sms")).ToArray()
+        For Each d In blocked
+            Directory.CreateDirectory(d)
+        Next
+        Try
+            site.Get("frmSendSMSInd.aspx")
+            site.Post(New Dictionary(Of String, String) From {{"txtRec", "0441234567"}, {"txtmsg", "later"}, {"lblDate", "25-Dec-2030"}}, "btnSend")
+            Assert.NotEqual("", site.Text("lblError"))
+            site.Get("frmSendSMSGroup.aspx")
+            SendSaved(site, New Dictionary(Of String, String) From {{"lstRecip", "vc R&D"}})
+            Assert.NotEqual("", site.Text("lblError"))
+            site.Get("frmSendSMSList.aspx")
+            SendSaved(site, New Dictionary(Of String, String) From {{"lstRecip", "one.lst"}})
+            Assert.NotEqual("", site.Text("lblError"))
+            Assert.Equal(20, Units(uid))
+        Finally
+            For Each d In blocked
+                Directory.Delete(d)
+            Next
+        End Try
     End Sub
 
     <Fact>
