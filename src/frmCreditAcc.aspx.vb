@@ -100,6 +100,8 @@ Public Class frmCreditAcc
             Try
                 uid = 1
                 Me.credit = dbUserAdmin.DebitAccount(owner, units, 0, uid, trans)
+                ' CreditAcc refuses (res 1) when the user no longer holds the units.
+                If uid <> 0 Then Throw New Exception("'Amount to Transfer' > 'Available Credit'")
                 cmd1 = BuildSQL.CreditUser(ud)
                 ud.UID = Session("UserID")
                 ud.Owner = dlUsers.SelectedItem.Text
@@ -133,7 +135,7 @@ Public Class frmCreditAcc
                     owner = Session("UserID")
                 End If
                 uid = 1
-                dbUserAdmin.TransferUnits(ud, owner, credit, uid)
+                If Not dbUserAdmin.TransferUnits(ud, owner, credit, uid) Then Throw New Exception("'Amount to Transfer' > 'Credits'")
                 txtRef.Text = uid
             Catch ex
                 lblError.Text = ex.Message

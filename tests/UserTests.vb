@@ -151,7 +151,13 @@ Public Class UserTests
             s.Post(F("dir", c(0), "txtUnits", c(1)), "btnTrans")
             Assert.Equal(c(2), s.Text("lblCrErr"))
         Next
-        Assert.Equal(5, Units(u))
+        ' u spends units after the page showed its 5: the server refuses the debit too.
+        Dim late As Site = AsSa("frmCreditAcc.aspx")
+        late.Post(F("dlUsers", u), target:="dlUsers")
+        Q("UPDATE Users SET AllowedSMS=2 WHERE UID=@p0", u)
+        late.Post(F("dir", "RBtn2", "txtUnits", "4"), "btnTrans")
+        Assert.Equal("'Amount to Transfer' > 'Available Credit'", late.Text("lblError"))
+        Assert.Equal(2, Units(u))
         Assert.Null(Q("SELECT id FROM TransferHistory WHERE TransferTo=@p0 OR TransferFrom=@p0", u))
     End Sub
 
