@@ -15,7 +15,7 @@ function listChosen(source, args) {
 <asp:TextBox ID="txtCnt" runat="server" Visible="false" />
 <asp:TextBox ID="txtDebits" runat="server" Visible="false" />
 <asp:TextBox ID="txtTar" runat="server" Visible="false" />
-<asp:Label ID="lblError" runat="server" ForeColor="Red" />
+<asp:UpdatePanel ID="UpdatePanel8" runat="server"><ContentTemplate><asp:Label ID="lblError" runat="server" ForeColor="Red" /></ContentTemplate></asp:UpdatePanel>
 <table>
     <tr>
         <td>To list:</td>
