@@ -11,14 +11,14 @@ Public Class Tools
     Public Shared Function HelpDebits(ByRef arrDebit As String(), ByRef arrPrefix As String() ) As Boolean
 
         Dim intIndex As Integer
-        dim lstrDirt as string =System.configuration.ConfigurationManager.AppSettings("Debit")
-        Dim strs As Array = split(lstrDirt, ";" )
+        dim lstrDebit as string =System.configuration.ConfigurationManager.AppSettings("Debit")
+        Dim strs As Array = split(lstrDebit, ";" )
         intIndex = 0
         Do While intIndex < strs.Length AndAlso strs(intIndex) <> ""
-            Dim sss as integer = strs(intIndex).LastIndexOf("-")
-            If sss > 0 then
-                 arrDebit(intIndex)= strs(intIndex).Substring(0,sss)
-                 arrPrefix(intIndex)= strs(intIndex).Substring(sss + 1)
+            Dim intDash as integer = strs(intIndex).LastIndexOf("-")
+            If intDash > 0 then
+                 arrDebit(intIndex)= strs(intIndex).Substring(0,intDash)
+                 arrPrefix(intIndex)= strs(intIndex).Substring(intDash + 1)
             End If
             intIndex += 1
         Loop
@@ -31,30 +31,30 @@ Public Class Tools
     ''' </summary>
     Public Shared Function GetDebit(ByVal numb As String) As Integer
 
-        Dim DebIt As String
+        Dim strPrefixes As String
         Dim intIndex As Integer
 
-        dim lstrDirt as string =System.configuration.ConfigurationManager.AppSettings("Debit")
+        dim lstrDebit as string =System.configuration.ConfigurationManager.AppSettings("Debit")
         ' This value is returned only when no entry holds a '-' after its first character.
-        Dim arrDebit As Integer = 3 ' Constant for other more debit
-        Dim strs As Array = split(lstrDirt, ";" )
+        Dim intDebit As Integer = 3 ' Constant for other more debit
+        Dim strs As Array = split(lstrDebit, ";" )
         'Process for exist debit
         For intIndex = 0 To strs.length-1
-            Dim sss as integer = strs(intIndex).LastIndexOf("-")
-            If sss > 0 then
+            Dim intDash as integer = strs(intIndex).LastIndexOf("-")
+            If intDash > 0 then
                 ' CInt throws when the part before the '-' is not numeric.
-                arrDebit = Cint (strs(intIndex).Substring(0,sss))
-                DebIt = strs(intIndex).Substring(sss + 1)
-                Dim Debets As Array = split(DebIt, "," )
+                intDebit = Cint (strs(intIndex).Substring(0,intDash))
+                strPrefixes = strs(intIndex).Substring(intDash + 1)
+                Dim arrPrefixes As Array = split(strPrefixes, "," )
                 Dim ii as integer
-                For ii= 0 To Debets.Length-1
-                    If numb.StartsWith(Debets(ii)) Then
-                        Return arrDebit
+                For ii= 0 To arrPrefixes.Length-1
+                    If numb.StartsWith(arrPrefixes(ii)) Then
+                        Return intDebit
                     End If
                 Next
             End If
         Next
-        Return arrDebit
+        Return intDebit
     End Function
    
     ''' <summary>

@@ -120,8 +120,7 @@ Public Class dbUserAdmin
             Dim dr As SqlDataReader
             Dim sqlCmd As SqlCommand
             Dim Comp As String
-            Dim networkArr As ArrayList
-            sqlCmd = New SqlCommand()
+            Dim compArr As ArrayList
             sqlCmd = New SqlCommand(sql)
             With sqlCmd
                 .Connection = cn
@@ -131,13 +130,13 @@ Public Class dbUserAdmin
                 .Parameters.AddWithValue("@uid", If(UserID, ""))
                 dr = .ExecuteReader
             End With
-            networkArr = New ArrayList(10)
+            compArr = New ArrayList(10)
 
             Do While dr.Read
                 Comp = dr("CompName")
-                networkArr.Add(Comp)
+                compArr.Add(Comp)
             Loop
-            Return networkArr
+            Return compArr
         Catch e As Exception
             Throw e
         Finally
@@ -161,22 +160,21 @@ Public Class dbUserAdmin
             End If
             Dim dr As SqlDataReader
             Dim sqlCmd As SqlCommand
-            Dim Comp As String
-            Dim networkArr As ArrayList
-            sqlCmd = New SqlCommand()
+            Dim VoteID As String
+            Dim voteArr As ArrayList
             sqlCmd = New SqlCommand(sql)
             With sqlCmd
                 .Connection = cn
                 .Parameters.AddWithValue("@uid", If(UserID, ""))
                 dr = .ExecuteReader
             End With
-            networkArr = New ArrayList(10)
+            voteArr = New ArrayList(10)
 
             Do While dr.Read
-                Comp = dr("VoteID")
-                networkArr.Add(Comp)
+                VoteID = dr("VoteID")
+                voteArr.Add(VoteID)
             Loop
-            Return networkArr
+            Return voteArr
         Catch e As Exception
             Throw e
         Finally
@@ -190,7 +188,7 @@ Public Class dbUserAdmin
     Public Shared Function CheckUserID(ByVal strUserID As String) As Boolean
         Dim SQLCmd As String
         SQLCmd = "SELECT UID FROM USERS WHERE UID='" & Replace(strUserID, "'", "''") & "'"
-        Dim ds As New DataSet
+        Dim ds As DataSet
         Try
             ds = dbCmds.SelectQuery(System.Configuration.ConfigurationManager.AppSettings("strConn"), SQLCmd)
             If ds.Tables(0).Rows.Count < 1 Then
@@ -333,16 +331,16 @@ Public Class dbUserAdmin
             cmd.Connection = cn
             Dim dr As SqlDataReader
             dr = cmd.ExecuteReader
-            Dim UserID As String
-            Dim UserArr As New ArrayList(10)
+            Dim Number As String
+            Dim NumberArr As New ArrayList(10)
             Do While dr.Read
                 ' An empty SourceAddr compares equal to Nothing in VB and is left out of the list.
                 If Not dr("SourceAddr") = Nothing Then
-                    UserID = dr("SourceAddr")
-                    UserArr.Add(UserID)
+                    Number = dr("SourceAddr")
+                    NumberArr.Add(Number)
                 End If
             Loop
-            Return UserArr
+            Return NumberArr
         Catch e As Exception
             Throw e
         Finally
@@ -357,11 +355,10 @@ Public Class dbUserAdmin
     Public Shared Function SelectUserDetails(strUserID As String) As UserDetails
         Dim SQLCmd As String
         SQLCmd = "SELECT * FROM Users WHERE UID='" & Replace(strUserID, "'", "''") & "'"
-        Dim ds As New DataSet
+        Dim ds As DataSet
         Try
             ds = dbCmds.SelectQuery(ConfigurationManager.AppSettings("strConn"), SQLCmd)
-            Dim u As UserDetails = PopulateUser(ds)
-            Return u
+            Return PopulateUser(ds)
         Catch e As Exception
             Throw e
         End Try

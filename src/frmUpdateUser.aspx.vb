@@ -212,7 +212,7 @@ Public Class frmUpdateUser
 
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
 
-        Dim termRef As Integer
+        Dim credit As Integer
         Try
             If dlUsers.SelectedIndex > -1 And dlUsers.SelectedValue <> "Users to Update Empty" Then
                 Dim user As UserDetails = dbUserAdmin.SelectUserDetails(dlUsers.SelectedItem.Text)
@@ -224,9 +224,9 @@ Public Class frmUpdateUser
 
                 Dim ref As Integer = -1
                 user.LastModified = Now
-                If dbUserAdmin.DeleteUser(user, userID, termRef, ref) = True Then
+                If dbUserAdmin.DeleteUser(user, userID, credit, ref) = True Then
                     If user.AllowedSMS > 0 Then
-                        Session("cr") = termRef
+                        Session("cr") = credit
                     End If
                     txtUser.Text = userID
                     txtRef.Text = ref
@@ -300,7 +300,7 @@ Public Class frmUpdateUser
         Dim objSender As New SmtpClient(ConfigurationManager.AppSettings("SMTP"))
         Try
             Dim strSql As String = "select LEFT(CONVERT(varchar(255), NEWID()), 6 ) as randpin"
-            Dim ds As New DataSet
+            Dim ds As DataSet
             ds = dbCmds.SelectQuery(ConfigurationManager.AppSettings("strConn"), strSql)
             Dim newpwd As String = ds.Tables(0).Rows(0).Item("randpin")
             Dim message As New MailMessage()
