@@ -32,14 +32,12 @@ Partial Class ctrlCalendar
     ''' </summary>
     Public Function GetDate() As String
         Dim dt As Date
-        Dim result As String
 
         If Len(Trim(lblDate.Text)) = 0 Then
             Return ""
         End If
         dt = CDate(lblDate.Text)
-        result = Format(dt, "dd-MMM-yyyy")
-        Return result
+        Return Format(dt, "dd-MMM-yyyy")
     End Function
 
     ''' <summary>
@@ -47,13 +45,11 @@ Partial Class ctrlCalendar
     ''' </summary>
     Public Function AddDate(ByVal i As Integer) As String
         Dim dt, df As Date
-        Dim result As String
 
         dt = CDate(lblDate.Text)
         df = DateAdd(DateInterval.Day, i, dt)
 
-        result = Format(df, "dd-MMM-yyyy")
-        Return result
+        Return Format(df, "dd-MMM-yyyy")
     End Function
 
     Public Sub SetDate(ByVal dt As Date)

@@ -61,7 +61,7 @@ Partial Class frmHistoryMain
             btnAdd.Visible = False
 
 
-            Dim dt As New DateTime
+            Dim dt As DateTime
             ' Converted back to DateTime, so both calendars start at midnight today.
             dt = Now.ToShortDateString
 
@@ -82,7 +82,7 @@ Partial Class frmHistoryMain
     Protected Sub btnReport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnReport.Click
         Dim strErr As String = ""
         Dim strSQlUsers As String = ""
-        Dim errFound As Boolean = False
+        Dim errFoundTo As Boolean = False
         Dim errFoundFrom As Boolean = False
         Dim errFoundRep As Boolean = False
         Dim access As String = Session("Access")
@@ -97,11 +97,11 @@ Partial Class frmHistoryMain
             Dim FromDate As ctrlCalendar = DirectCast(UpdatePanel6.FindControl("CtrlFrom"), ctrlCalendar)
             Dim ToDate As ctrlCalendar = DirectCast(UpdatePanel7.FindControl("CtrlTo"), ctrlCalendar)
 
-            Dim df As String = FromDate.GetDate().ToString
-            Dim dt As String = ToDate.GetDate().ToString
+            Dim df As String = FromDate.GetDate()
+            Dim dt As String = ToDate.GetDate()
 
             ' Gives "<calendar date text> HH:MM"; for example, hour "09" and minute "30" append "
-            ' 09:30". The date part's format comes from GetDate().ToString and the server culture,
+            ' 09:30". The date part's format comes from GetDate() and the server culture,
             ' and both CDate below and the SQL have to parse it.
             strFrom = df + " " + lstH.SelectedValue + ":" + lstM.SelectedValue
             strTo = dt + " " + lstHT.SelectedValue + ":" + lstMT.SelectedValue
@@ -118,7 +118,7 @@ Partial Class frmHistoryMain
 
                 If CDate(strTo) < DateAdd(DateInterval.Day, -186, Now()) Then
                     lblErr.Text += "End Date is more then 6 months ago. "
-                    errFound = True
+                    errFoundTo = True
                 End If
 
             End If
@@ -130,7 +130,7 @@ Partial Class frmHistoryMain
                 errFoundRep = True
             End If
 
-            If errFoundFrom Or errFound Or errFoundRep Then
+            If errFoundFrom Or errFoundTo Or errFoundRep Then
                 Return
             End If
 
@@ -371,8 +371,8 @@ Partial Class frmHistoryMain
     End Function
 
     'create sql statement
-    Private Sub BuildSelect(ByRef ex As String)
-        Dim field As String
+    Private Sub BuildSelect(ByRef strSQL As String)
+        Dim strWhere As String
         Dim access As String = Session("Access")
         Dim LstVal As Int32
 
@@ -390,7 +390,7 @@ Partial Class frmHistoryMain
 
         Select Case LstVal
             Case 1 ' Credit/debit history
-                field = BuildWhere("dateoftransfer") 'where clause
+                strWhere = BuildWhere("dateoftransfer") 'where clause
                 ' Access 12 and 4 get every transfer with no user filter.
                 If (access <> 12) And (access <> 4) Then
 
@@ -399,108 +399,108 @@ Partial Class frmHistoryMain
                         ' cast to varchar so both halves of the UNION have matching column types,
                         ' and a 50-unit outgoing transfer shows as "50-". UNION also drops rows
                         ' that are identical in every column.
-                        ex = "select transferfrom as UserID,CAST(transferedunits AS varchar(10)) as Credits,'' as Debits, "
-                        ex = ex & "dateoftransfer as Date  from TransferHistory " & field & " and transferto='" & Session("UserID") & "'"
-                        ex = ex & " union "
-                        ex = ex & "select transferto as UserID,'' as Credits,CAST(transferedunits AS varchar(10))+'-' as Debits, "
-                        ex = ex & "dateoftransfer as Date  from TransferHistory " & field & " and transferfrom='" & Session("UserID") & "'"
-                        ex = ex & "order by  Date DESC "
+                        strSQL = "select transferfrom as UserID,CAST(transferedunits AS varchar(10)) as Credits,'' as Debits, "
+                        strSQL = strSQL & "dateoftransfer as Date  from TransferHistory " & strWhere & " and transferto='" & Session("UserID") & "'"
+                        strSQL = strSQL & " union "
+                        strSQL = strSQL & "select transferto as UserID,'' as Credits,CAST(transferedunits AS varchar(10))+'-' as Debits, "
+                        strSQL = strSQL & "dateoftransfer as Date  from TransferHistory " & strWhere & " and transferfrom='" & Session("UserID") & "'"
+                        strSQL = strSQL & "order by  Date DESC "
                     Else
-                        ex = "select TransferFrom as TranFrom, TransferTo as TranTo, TransferedUnits as Units,DateOfTransfer as Date, Interface, id as Ref "
-                        ex = ex & " from transferhistory " & field
+                        strSQL = "select TransferFrom as TranFrom, TransferTo as TranTo, TransferedUnits as Units,DateOfTransfer as Date, Interface, id as Ref "
+                        strSQL = strSQL & " from transferhistory " & strWhere
                         ' Rows where the caller, or any user whose owner is the caller, is on
                         ' either side of the transfer.
-                        ex = ex & " and (TransferFrom='" & Session("UserID") & "' or "
-                        ex = ex & " TransferFrom in (select uid from users where owner='" & Session("UserID") & "') or "
-                        ex = ex & " TransferTo='" & Session("UserID") & "' or "
-                        ex = ex & " TransferTo in (select uid from users where owner='" & Session("UserID") & "')) "
+                        strSQL = strSQL & " and (TransferFrom='" & Session("UserID") & "' or "
+                        strSQL = strSQL & " TransferFrom in (select uid from users where owner='" & Session("UserID") & "') or "
+                        strSQL = strSQL & " TransferTo='" & Session("UserID") & "' or "
+                        strSQL = strSQL & " TransferTo in (select uid from users where owner='" & Session("UserID") & "')) "
 
-                        ex = ex & " order by  dateoftransfer DESC "
+                        strSQL = strSQL & " order by  dateoftransfer DESC "
                     End If
                 Else
                     'activator can see all transactions
-                    ex = "select TransferFrom as TranFrom, TransferTo as TranTo, TransferedUnits as Units,DateOfTransfer as Date, Interface, id as Ref "
-                    ex = ex & " from transferhistory " & field
-                    ex = ex & " order by  dateoftransfer DESC "
+                    strSQL = "select TransferFrom as TranFrom, TransferTo as TranTo, TransferedUnits as Units,DateOfTransfer as Date, Interface, id as Ref "
+                    strSQL = strSQL & " from transferhistory " & strWhere
+                    strSQL = strSQL & " order by  dateoftransfer DESC "
 
                 End If
 
             Case 2 'number to number
-                field = BuildWhere("LogDate")
-                ex = "select dest as SentTo,SMS, UID as FromUser,LogDate from SentSMS " & field
+                strWhere = BuildWhere("LogDate")
+                strSQL = "select dest as SentTo,SMS, UID as FromUser,LogDate from SentSMS " & strWhere
                 If (access <> 12) And (access <> 4) Then
-                    ex = ex & " and uid='" & Session("UserID") & "' "
+                    strSQL = strSQL & " and uid='" & Session("UserID") & "' "
                 End If
 
                 If Len(Trim(txt.Text)) <> 0 Then
-                    ex = ex & " and dest='" & SqlQuote(Trim(txt.Text)) & "' "
+                    strSQL = strSQL & " and dest='" & SqlQuote(Trim(txt.Text)) & "' "
                 End If
 
 
                 ' Only status 0 rows; report 8 lists the rows with any other status.
-                ex = ex & " and status=0 order by logdate desc"
+                strSQL = strSQL & " and status=0 order by logdate desc"
             Case 3 'from selected number
-                field = BuildWhere("LogDate")
-                ex = "select dest as SentTo,SMS, LogDate from SentSMS " & field
-                ex = ex & " and uid='" & SqlQuote(Trim(dl.SelectedValue)) & "' "
-                ex = ex & " and status=0 order by logdate desc"
+                strWhere = BuildWhere("LogDate")
+                strSQL = "select dest as SentTo,SMS, LogDate from SentSMS " & strWhere
+                strSQL = strSQL & " and uid='" & SqlQuote(Trim(dl.SelectedValue)) & "' "
+                strSQL = strSQL & " and status=0 order by logdate desc"
 
             Case 4 'total send sms/ + user; fld is for provider only  
-                field = BuildWhere("LogDate")
-                ex = "select uid,count(ID) as TotalSentSMS from SentSMS" & field
+                strWhere = BuildWhere("LogDate")
+                strSQL = "select uid,count(ID) as TotalSentSMS from SentSMS" & strWhere
 
                 If (access = 12) Or (access = 4) Then
                     ' One row per uid with its message count; uid<>'' drops rows without a user.
-                    ex = ex & " and uid<>'' and status=0 Group by uid"
+                    strSQL = strSQL & " and uid<>'' and status=0 Group by uid"
                 ElseIf access = 0 Then 'user view subordinate's transactions                             
                     Dim myuser As UserDetails = Session("myUser")
-                    ex = ex & " and uid='" & myuser.UID & "' and status=0 Group by uid"
+                    strSQL = strSQL & " and uid='" & myuser.UID & "' and status=0 Group by uid"
                 Else
-                    ex = ex & " and (uid='" & Session("UserID") & "' or "
-                    ex = ex & " uid in (select uid from users where owner='" & Session("UserID") & "')) and status=0 Group by uid"
+                    strSQL = strSQL & " and (uid='" & Session("UserID") & "' or "
+                    strSQL = strSQL & " uid in (select uid from users where owner='" & Session("UserID") & "')) and status=0 Group by uid"
                 End If
 
             Case 5 'from number to number - all received
-                field = BuildWhere("Received")
-                ex = "select destadr as OnMSISDN,msisdn as FromMSISDN,received as DateTime,SMS from Receivedsms " & field
+                strWhere = BuildWhere("Received")
+                strSQL = "select destadr as OnMSISDN,msisdn as FromMSISDN,received as DateTime,SMS from Receivedsms " & strWhere
 
 
                 If (access <> 12) And (access <> 4) Then 'for activators nothing to add;show all
                     If Len(Trim(dl.SelectedValue)) <> 0 Then
-                        ex = ex & " and destadr='" & SqlQuote(Trim(dl.SelectedValue)) & "' "
+                        strSQL = strSQL & " and destadr='" & SqlQuote(Trim(dl.SelectedValue)) & "' "
                     End If
 
                     ' For access other than 2, the receiving number is also tied to the caller's
                     ' sourceaddr in users, on top of any number chosen in dl.
                     If access <> 2 Then 'provider can selc. number from list
-                        ex = ex & " and destadr=(select sourceaddr from users where uid='" & Session("UserID") & "') "
+                        strSQL = strSQL & " and destadr=(select sourceaddr from users where uid='" & Session("UserID") & "') "
                     End If
 
                 Else
                     If Len(Trim(txt.Text)) <> 0 Then
-                        ex = ex & " and destadr='" & SqlQuote(Trim(txt.Text)) & "' "
+                        strSQL = strSQL & " and destadr='" & SqlQuote(Trim(txt.Text)) & "' "
                     End If
 
                 End If
 
                 ' The advanced filters (txtFromN, txtSMS) apply only to this report, and
                 ' Hide_advance clears them when another report is chosen.
-                ex = ex & " and status is null "
+                strSQL = strSQL & " and status is null "
 
                 'advanced
                 If Len(Trim(txtFromN.Text)) > 0 Then
-                    ex = ex & " and msisdn='" & SqlQuote(Trim(txtFromN.Text)) & "'"
+                    strSQL = strSQL & " and msisdn='" & SqlQuote(Trim(txtFromN.Text)) & "'"
                 End If
 
                 If Len(Trim(txtSMS.Text)) > 0 Then
                     ' Substring match on the message text. The value is quoted, but % and _ inside
                     ' it still act as LIKE wildcards.
-                    ex = ex & " and SMS like '%" & SqlQuote(Trim(txtSMS.Text)) & "%'"
+                    strSQL = strSQL & " and SMS like '%" & SqlQuote(Trim(txtSMS.Text)) & "%'"
 
                 End If
 
 
-                ex = ex & " order by received desc"
+                strSQL = strSQL & " order by received desc"
 
             Case 6 'sms from ser number - added service name
 
@@ -508,55 +508,55 @@ Partial Class frmHistoryMain
                 ' case lists messages received from the given msisdn.
                 If (access = 2) And (Len(dl.SelectedValue) <> 0) Then
                     'sms from particular short code or long number
-                    field = BuildWhere("logdate")
-                    ex = "select source as SentFromNumber,appname as ServName, dest as SentToNumber,SMS, logdate as Date_Time from Sentsms " & field
-                    ex = ex & " and source='" & SqlQuote(dl.SelectedValue) & "' "
+                    strWhere = BuildWhere("logdate")
+                    strSQL = "select source as SentFromNumber,appname as ServName, dest as SentToNumber,SMS, logdate as Date_Time from Sentsms " & strWhere
+                    strSQL = strSQL & " and source='" & SqlQuote(dl.SelectedValue) & "' "
                 Else
-                    field = BuildWhere("Received")
-                    ex = "select destadr as Received_on_MSISDN,msisdn as From_MSISDN,received as Date_Time,SMS  from Receivedsms " & field
+                    strWhere = BuildWhere("Received")
+                    strSQL = "select destadr as Received_on_MSISDN,msisdn as From_MSISDN,received as Date_Time,SMS  from Receivedsms " & strWhere
 
                     'access = provider
                     If access = 2 Then
                         If Len(dl.SelectedValue) <> 0 Then
-                            ex = ex & " and msisdn='" & SqlQuote(dl.SelectedValue) & "' "
+                            strSQL = strSQL & " and msisdn='" & SqlQuote(dl.SelectedValue) & "' "
                         End If
                     Else
                         If Len(Trim(txt.Text)) <> 0 Then
-                            ex = ex & " and msisdn='" & SqlQuote(Trim(txt.Text)) & "' "
+                            strSQL = strSQL & " and msisdn='" & SqlQuote(Trim(txt.Text)) & "' "
                         End If
                     End If
 
                     If (access <> 12) And (access <> 4) And (access <> 2) Then
-                        ex = ex & " and destadr=(select sourceaddr from users where uid='" & Session("UserID") & "') "
+                        strSQL = strSQL & " and destadr=(select sourceaddr from users where uid='" & Session("UserID") & "') "
                     End If
 
 
-                    ex = ex & " and status is null "
-                    ex = ex & " order by received desc"
+                    strSQL = strSQL & " and status is null "
+                    strSQL = strSQL & " order by received desc"
                 End If
 
             Case 7
-                field = BuildWhere("Received")
-                ex = "select source as DeliveryRecFrom,dest as SMSSendFromMSISDN,received as Date_Time,msg_id from Receipts " & field
+                strWhere = BuildWhere("Received")
+                strSQL = "select source as DeliveryRecFrom,dest as SMSSendFromMSISDN,received as Date_Time,msg_id from Receipts " & strWhere
 
                 If Len(Trim(txt.Text)) <> 0 Then
-                    ex = ex & " and source='" & SqlQuote(Trim(txt.Text)) & "' "
+                    strSQL = strSQL & " and source='" & SqlQuote(Trim(txt.Text)) & "' "
                 End If
                 If (access <> 12) And (access <> 4) Then
-                    ex = ex & " and dest=(select sourceaddr from users where uid='" & Session("UserID") & "') "
+                    strSQL = strSQL & " and dest=(select sourceaddr from users where uid='" & Session("UserID") & "') "
                 End If
-                ex = ex & " order by received desc"
+                strSQL = strSQL & " order by received desc"
 
             Case 8
-                field = BuildWhere("LogDate")
-                ex = "select * from SentSMS" & field
+                strWhere = BuildWhere("LogDate")
+                strSQL = "select * from SentSMS" & strWhere
 
                 ' Only access 12 sees every user's failed rows here. Access 4, unlike in the other
                 ' reports, is limited to its own uid.
                 If (access = 12) Then
-                    ex = ex & " and uid<>'' and status<>0 order by logdate desc"
+                    strSQL = strSQL & " and uid<>'' and status<>0 order by logdate desc"
                 Else
-                    ex = ex & " and uid='" & Session("UserID") & "' and status<>0 order by logdate desc"
+                    strSQL = strSQL & " and uid='" & Session("UserID") & "' and status<>0 order by logdate desc"
                 End If
 
         End Select
@@ -803,8 +803,8 @@ Partial Class frmHistoryMain
         Session("Random") = 1 'multiple report in 1:off
 
         ' The title's range is the one on the page, as the report had it.
-        strFrom = DirectCast(UpdatePanel6.FindControl("CtrlFrom"), ctrlCalendar).GetDate().ToString + " " + lstH.SelectedValue + ":" + lstM.SelectedValue
-        strTo = DirectCast(UpdatePanel7.FindControl("CtrlTo"), ctrlCalendar).GetDate().ToString + " " + lstHT.SelectedValue + ":" + lstMT.SelectedValue
+        strFrom = DirectCast(UpdatePanel6.FindControl("CtrlFrom"), ctrlCalendar).GetDate() + " " + lstH.SelectedValue + ":" + lstM.SelectedValue
+        strTo = DirectCast(UpdatePanel7.FindControl("CtrlTo"), ctrlCalendar).GetDate() + " " + lstHT.SelectedValue + ":" + lstMT.SelectedValue
         BuildTitle()
 
         ds = CType(Session("GridView"), DataSet)
@@ -889,11 +889,11 @@ Partial Class frmHistoryMain
         Dim path As String = ConfigurationManager.AppSettings("ListPath")
         Dim fullpath As String = path + Session("UserId") + "\"
         Dim filepath As String = fullpath + "ServiceNum.txt"
-        Dim deleteDirectory As New DirectoryInfo(fullpath)
+        Dim userDirectory As New DirectoryInfo(fullpath)
         ' Creates the per-user folder if it is missing. The file may still be absent, in which
         ' case dl stays empty and lblErr says so.
-        If Not deleteDirectory.Exists Then
-            deleteDirectory.Create()
+        If Not userDirectory.Exists Then
+            userDirectory.Create()
         End If
 
         dl.Items.Clear()
@@ -966,7 +966,7 @@ Partial Class frmHistoryMain
         Session("Add") = 1 'multiple report
         Dim strErr As String = ""
         Dim strSQlUsers As String = ""
-        Dim errFound As Boolean = False
+        Dim errFoundTo As Boolean = False
         Dim errFoundFrom As Boolean = False
         Dim errFoundRep As Boolean = False
         Dim access As String = Session("Access")
@@ -977,8 +977,8 @@ Partial Class frmHistoryMain
             Dim FromDate As ctrlCalendar = DirectCast(UpdatePanel6.FindControl("CtrlFrom"), ctrlCalendar)
             Dim ToDate As ctrlCalendar = DirectCast(UpdatePanel7.FindControl("CtrlTo"), ctrlCalendar)
 
-            Dim df As String = FromDate.GetDate().ToString
-            Dim dt As String = ToDate.GetDate().ToString
+            Dim df As String = FromDate.GetDate()
+            Dim dt As String = ToDate.GetDate()
 
             strFrom = df + " " + lstH.SelectedValue + ":" + lstM.SelectedValue
             strTo = dt + " " + lstHT.SelectedValue + ":" + lstMT.SelectedValue
@@ -993,7 +993,7 @@ Partial Class frmHistoryMain
 
                 If CDate(strTo) < DateAdd(DateInterval.Day, -186, Now()) Then
                     lblErr.Text += "End Date is more then a month ago. "
-                    errFound = True
+                    errFoundTo = True
                 End If
 
             End If
@@ -1003,7 +1003,7 @@ Partial Class frmHistoryMain
                 errFoundRep = True
             End If
 
-            If errFoundFrom Or errFound Or errFoundRep Then
+            If errFoundFrom Or errFoundTo Or errFoundRep Then
                 Return
             End If
 
@@ -1017,16 +1017,16 @@ Partial Class frmHistoryMain
     End Sub
 
     Private Sub DisplayGrid(ByVal SortField As String)
-        Dim ds As New DataSet
-        Dim ex As String
+        Dim ds As DataSet
+        Dim strSQL As String
         Dim strconn As String = ConfigurationManager.AppSettings("strConn")
         Dim temp As DataSet = New DataSet
         Try
 
             lbInfo.Text = ""
 
-            BuildSelect(ex)
-            ds = dbCmds.SelectQuery(strconn, ex)        'retrieve sql statement results  
+            BuildSelect(strSQL)
+            ds = dbCmds.SelectQuery(strconn, strSQL)        'retrieve sql statement results  
 
             ' Combining mode merges the rows of the previous report in Session("GridView") into
             ' the new result, so the total and any later random pick cover both.
@@ -1076,9 +1076,9 @@ Partial Class frmHistoryMain
             txtN.Visible = True 'random
             btnRandom.Visible = True 'random
 
-        Catch ex1 As Exception
+        Catch ex As Exception
             lblError.Visible = True
-            lblError.Text = ex1.Message
+            lblError.Text = ex.Message
         End Try
     End Sub
 
@@ -1090,25 +1090,25 @@ Partial Class frmHistoryMain
         dgReport.PageIndex = 0 'returned to 1 page
 
         'create custom sort order
-        sSortField = e.SortExpression.ToString
+        sSortField = e.SortExpression
 
         ' Clicking the same column flips the direction stored in Session("Order"), while a new
         ' column always starts ascending. btnReport_Click and btnRandom_Click reset the order to
         ' DESC, so the next click on the last sorted column gives ASC.
         If sSortField = Session("Column") Then
             If Session("Order") = "ASC" Then
-                strOrderBy = e.SortExpression.ToString & " DESC"
+                strOrderBy = e.SortExpression & " DESC"
                 Session("Order") = "DESC"
             Else
-                strOrderBy = e.SortExpression.ToString & " ASC"
+                strOrderBy = e.SortExpression & " ASC"
                 Session("Order") = "ASC"
             End If
         Else
-            strOrderBy = e.SortExpression.ToString & " ASC"
+            strOrderBy = e.SortExpression & " ASC"
             Session("Order") = "ASC"
         End If
 
-        Session("Column") = e.SortExpression.ToString
+        Session("Column") = e.SortExpression
         Call BindData()
 
     End Sub

@@ -19,7 +19,7 @@ Public Class frmReportPrint
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strTit As String
-        Dim strP As String
+        Dim strPeriod As String
 
         If Session("UserID") = Nothing Then Server.Transfer("Default.aspx")
         If Not Page.IsPostBack Then
@@ -29,11 +29,11 @@ Public Class frmReportPrint
             Me.lbTitle.Text = Server.HtmlEncode(strTit)
             Dim intC As Integer
 
-            strP = Request.QueryString("Period") 'date from
-            If strP = "NOT" Then
+            strPeriod = Request.QueryString("Period") 'date from
+            If strPeriod = "NOT" Then
                 Me.LbPeriod.Text = ""
             Else
-                Me.LbPeriod.Text = "Period: " & Server.HtmlEncode(strP)
+                Me.LbPeriod.Text = "Period: " & Server.HtmlEncode(strPeriod)
             End If
 
             intC = Request.QueryString("C")
@@ -49,11 +49,11 @@ Public Class frmReportPrint
     End Sub
     Private Sub DisplayGrid(ByVal strSQL As String)
 
-        Dim ds As New DataSet
+        Dim ds As DataSet
         Try
             ds = dbCmds.SelectQuery(ConfigurationManager.AppSettings("strConn"), strSQL)
-            Dim ViewUserPayment As New DataView(ds.Tables(0))
-            Me.dgReport.DataSource = ViewUserPayment
+            Dim dv As New DataView(ds.Tables(0))
+            Me.dgReport.DataSource = dv
             Me.dgReport.DataBind()
             If ds.Tables.Count > 1 Then
                 Me.txtTotal.Text = ds.Tables(1).Rows(0)(0)
