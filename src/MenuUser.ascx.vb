@@ -36,8 +36,7 @@ Public Class MenuUser
         ' whose menu is limited by its permission digits.
         If Session("credit") = "-1" Then
             user = Session("owner")
-            Dim str As String = udet.SubUser
-            set_menu(str)
+            set_menu(udet.SubUser)
         Else
             user = Session("UserID")
         End If

@@ -129,31 +129,31 @@ Public Class frmServCompAdmin
 
     Public Sub dgrid1_Update(ByVal sender As Object, ByVal e As DataGridCommandEventArgs)
         Dim blnError As Boolean = False
-        Dim strID, strSQL, str0, str1, str2, str3, str4, str5 As String
+        Dim strID, strSQL, strUserID, strCompName, strBeginT, strEndT, strSMSReply, strSendRef As String
         Try
-            str0 = CType(e.Item.FindControl("txt0"), TextBox).Text
-            If Len(Trim(str0)) = 0 Then
+            strUserID = CType(e.Item.FindControl("txt0"), TextBox).Text
+            If Len(Trim(strUserID)) = 0 Then
                 lblError.Text = " UserID must not be left blank. "
                 blnError = True
             End If
-            str1 = CType(e.Item.FindControl("txt1"), TextBox).Text
-            If Len(Trim(str1)) = 0 Then
+            strCompName = CType(e.Item.FindControl("txt1"), TextBox).Text
+            If Len(Trim(strCompName)) = 0 Then
                 lblError.Text &= " Competition name must not be left blank. "
                 blnError = True
             End If
-            str2 = CType(e.Item.FindControl("txt2"), TextBox).Text
-            str3 = CType(e.Item.FindControl("txt3"), TextBox).Text
-            If Not IsDate(Trim(str2)) Then
+            strBeginT = CType(e.Item.FindControl("txt2"), TextBox).Text
+            strEndT = CType(e.Item.FindControl("txt3"), TextBox).Text
+            If Not IsDate(Trim(strBeginT)) Then
                 blnError = True
                 lblError.Text &= "BeginDateTime is not a valid date. "
             End If
-            If Not IsDate(Trim(str3)) Then
+            If Not IsDate(Trim(strEndT)) Then
                 blnError = True
                 lblError.Text &= "EndDateTime is not a valid date. "
             End If
 
-            str4 = CType(e.Item.FindControl("txt4"), TextBox).Text
-            str5 = CType(e.Item.FindControl("txt5"), TextBox).Text
+            strSMSReply = CType(e.Item.FindControl("txt4"), TextBox).Text
+            strSendRef = CType(e.Item.FindControl("txt5"), TextBox).Text
             strID = CType(e.Item.FindControl("lbl1"), Label).Text
 
             '---- if not ok, abort
@@ -161,18 +161,18 @@ Public Class frmServCompAdmin
 
             If strID <> "" Then
                 strSQL = "Update compsetup set "
-                strSQL &= "uid='" & Replace(str0, "'", "''") & "', "
-                strSQL &= "Compname='" & Replace(str1, "'", "''") & "', "
-                strSQL &= "begint='" & Replace(str2, "'", "''") & "',"
-                strSQL &= "endt='" & Replace(str3, "'", "''") & "',"
-                strSQL &= "smsreply='" & Replace(str4, "'", "''") & "',"
-                strSQL &= "sendref='" & Replace(str5, "'", "''") & "' "
+                strSQL &= "uid='" & Replace(strUserID, "'", "''") & "', "
+                strSQL &= "Compname='" & Replace(strCompName, "'", "''") & "', "
+                strSQL &= "begint='" & Replace(strBeginT, "'", "''") & "',"
+                strSQL &= "endt='" & Replace(strEndT, "'", "''") & "',"
+                strSQL &= "smsreply='" & Replace(strSMSReply, "'", "''") & "',"
+                strSQL &= "sendref='" & Replace(strSendRef, "'", "''") & "' "
                 strSQL &= " where id=" & strID
                 dbCmds.UpdateQuery(ConfigurationManager.AppSettings("strConn"), strSQL)
 
             Else
                 strSQL = "insert into compsetup (CompName,begint,endt,SMSreply,SendRef,uid) values "
-                strSQL &= "('" & Replace(str1, "'", "''") & "','" & Replace(str2, "'", "''") & "','" & Replace(str3, "'", "''") & "','" & Replace(str4, "'", "''") & "','" & Replace(str5, "'", "''") & "','" & Replace(str0, "'", "''") & "')"
+                strSQL &= "('" & Replace(strCompName, "'", "''") & "','" & Replace(strBeginT, "'", "''") & "','" & Replace(strEndT, "'", "''") & "','" & Replace(strSMSReply, "'", "''") & "','" & Replace(strSendRef, "'", "''") & "','" & Replace(strUserID, "'", "''") & "')"
                 dbCmds.InsertQuery(ConfigurationManager.AppSettings("strConn"), strSQL)
 
             End If
@@ -203,21 +203,21 @@ Public Class frmServCompAdmin
         dbCmds.DeleteQuery(ConfigurationManager.AppSettings("strConn"), strSQL)
 
         Try
-            Dim numPagesOne, numPagesTwo As Integer
+            Dim intPageNo, intRemainder As Integer
 
             If intIndex < dgrid1.PageSize Then
-                numPagesOne = 1
+                intPageNo = 1
             Else
-                numPagesTwo = intIndex Mod dgrid1.PageSize
+                intRemainder = intIndex Mod dgrid1.PageSize
                 ' Only the last row alone on its page leaves that page empty.
-                If numPagesTwo = 0 And intIndex = dView.Count - 1 Then
-                    numPagesOne = Int(intIndex / Int(dgrid1.PageSize))
+                If intRemainder = 0 And intIndex = dView.Count - 1 Then
+                    intPageNo = Int(intIndex / Int(dgrid1.PageSize))
                 Else
-                    numPagesOne = Int(intIndex / Int(dgrid1.PageSize)) + 1
+                    intPageNo = Int(intIndex / Int(dgrid1.PageSize)) + 1
                 End If
             End If
 
-            dgrid1.CurrentPageIndex = numPagesOne - 1
+            dgrid1.CurrentPageIndex = intPageNo - 1
             ReloadGrid()
         Catch ex As Exception
             lblError.Text = ex.Message
@@ -250,25 +250,25 @@ Done:
         dView = New DataView(dSet.Tables(0))
 
         Try
-            Dim numPagesOne, numPagesTwo As Integer
+            Dim intPageNo, intRemainder As Integer
 
             If dView.Count <= dgrid1.PageSize Then
-                numPagesOne = 1 'set the page to 1
-                numPagesTwo = dView.Count
+                intPageNo = 1 'set the page to 1
+                intRemainder = dView.Count
             Else
-                numPagesTwo = dView.Count Mod dgrid1.PageSize
-                If numPagesTwo = 0 Then
-                    numPagesOne = Int(dView.Count / dgrid1.PageSize)
+                intRemainder = dView.Count Mod dgrid1.PageSize
+                If intRemainder = 0 Then
+                    intPageNo = Int(dView.Count / dgrid1.PageSize)
                 Else
-                    numPagesOne = Int(dView.Count / dgrid1.PageSize) + 1
+                    intPageNo = Int(dView.Count / dgrid1.PageSize) + 1
                 End If
             End If
 
-            dgrid1.CurrentPageIndex = numPagesOne - 1
-            If numPagesTwo = 0 Then
+            dgrid1.CurrentPageIndex = intPageNo - 1
+            If intRemainder = 0 Then
                 dgrid1.EditItemIndex = dgrid1.PageSize - 1
             Else
-                dgrid1.EditItemIndex = numPagesTwo - 1
+                dgrid1.EditItemIndex = intRemainder - 1
             End If
             dgrid1.DataSource = dView
             dgrid1.DataBind()
@@ -366,9 +366,9 @@ Done:
             Dim strTo As String
             Dim dteFrom As ctrlCalendar = CType(UpdatePanel2.FindControl("CtrlFrom"), ctrlCalendar)
             Dim dteTo As ctrlCalendar = CType(UpdatePanel2.FindControl("CtrlTo"), ctrlCalendar)
-            txtFrom = dteFrom.GetDate.ToString
-            strTo = dteTo.GetDate.ToString
-            txtTo = dteTo.AddDate(1).ToString
+            txtFrom = dteFrom.GetDate
+            strTo = dteTo.GetDate
+            txtTo = dteTo.AddDate(1)
             strSQL &= " and dt>= '" & txtFrom & "' and dt <='" & txtTo & "' "
         End If
 
@@ -450,7 +450,7 @@ Done:
 
     Protected Sub btnRandom_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRandom.Click
         Dim nValue As Long
-        Dim Randomvalue As Long = 0
+        Dim nRowCount As Long = 0
         Dim counter As Integer
         Dim flag As Boolean = False
         Dim N As Integer
@@ -467,14 +467,14 @@ Done:
         Try
             'build title
             BuildTitle()
-            Dim NewDataSet As DataSet = CType(Session("GridView"), DataSet)
-            Dim NewDatable As DataTable = NewDataSet.Tables(0).Clone
-            Dim Newdset As DataSet = NewDataSet.Clone
-            If NewDataSet.Tables(0).Rows.Count > 0 Then
-                Randomvalue = NewDataSet.Tables(0).Rows.Count
-                If N > Randomvalue Then N = CInt(Randomvalue)
+            Dim dsGrid As DataSet = CType(Session("GridView"), DataSet)
+            Dim NewDatable As DataTable = dsGrid.Tables(0).Clone
+            Dim Newdset As DataSet = dsGrid.Clone
+            If dsGrid.Tables(0).Rows.Count > 0 Then
+                nRowCount = dsGrid.Tables(0).Rows.Count
+                If N > nRowCount Then N = CInt(nRowCount)
 
-nextvalue:      nValue = Int((Randomvalue * SecureRnd()) + 1)
+nextvalue:      nValue = Int((nRowCount * SecureRnd()) + 1)
                 flag = False
                 For counter = 0 To N - 1
                     If repeated(counter) = nValue Then
@@ -483,7 +483,7 @@ nextvalue:      nValue = Int((Randomvalue * SecureRnd()) + 1)
                     End If
                 Next
                 If flag = False Then
-                    Newdset.Tables(0).ImportRow(NewDataSet.Tables(0).Rows(nValue - 1))
+                    Newdset.Tables(0).ImportRow(dsGrid.Tables(0).Rows(nValue - 1))
                     repeated(i) = nValue
                     i = i + 1
                 End If
@@ -561,7 +561,7 @@ nextvalue:      nValue = Int((Randomvalue * SecureRnd()) + 1)
         BindData()
     End Sub
 
-    Public Overrides Sub VerifyRenderingInServerForm(ByVal dgreport As System.Web.UI.Control)
+    Public Overrides Sub VerifyRenderingInServerForm(ByVal ctrl As System.Web.UI.Control)
 
     End Sub
 
@@ -587,9 +587,9 @@ nextvalue:      nValue = Int((Randomvalue * SecureRnd()) + 1)
         If Ch1.Checked = True Then
             Dim dteFrom As ctrlCalendar = CType(UpdatePanel2.FindControl("CtrlFrom"), ctrlCalendar)
             Dim dteTo As ctrlCalendar = CType(UpdatePanel2.FindControl("CtrlTo"), ctrlCalendar)
-            txtFrom = dteFrom.GetDate.ToString
+            txtFrom = dteFrom.GetDate
             If txtFrom <> "" Then Title &= " Period " & txtFrom
-            txtTo = dteTo.GetDate.ToString
+            txtTo = dteTo.GetDate
             If txtTo <> "" Then Title &= " - " & txtTo
         End If
         Session("Title") = Title

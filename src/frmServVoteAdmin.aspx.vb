@@ -350,15 +350,15 @@ Public Class frmServVoteAdmin
     Protected Sub dgReport_RowDataBound(ByVal sender As Object, _
     ByVal e As GridViewRowEventArgs) Handles dgReport.RowDataBound
         If e.Row.RowType = DataControlRowType.Header Then
-            Dim grdView As New GridViewRow(0, -1, _
+            Dim headerRow As New GridViewRow(0, -1, _
             DataControlRowType.Header, DataControlRowState.Normal)
 
             Dim headerCell As New TableHeaderCell()
             headerCell.HorizontalAlign = HorizontalAlign.Center
             headerCell.Text = Server.HtmlEncode(CType(Session("Title"), String))
 
-            grdView.Controls.Add(headerCell)
-            DirectCast(dgReport.Controls(0), Table).Rows.AddAt(0, grdView)
+            headerRow.Controls.Add(headerCell)
+            DirectCast(dgReport.Controls(0), Table).Rows.AddAt(0, headerRow)
             headerCell.ColumnSpan = e.Row.Cells.Count
         End If
         If e.Row.RowType = DataControlRowType.Footer Then
