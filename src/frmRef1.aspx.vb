@@ -59,15 +59,15 @@ Public Class frmRef1
                     Me.lb2.Text = Server.HtmlEncode(Request.QueryString("To"))
                     Me.tl3.Text = "Account to be Debited:"
                     Me.tl4.Text = "Available Credit:"
-                    Dim intC1 As Integer
-                    intC1 = CInt(Request.QueryString("Debit"))
-                    If intC1 = -1 Then  'if info required
+                    Dim intDebit As Integer
+                    intDebit = CInt(Request.QueryString("Debit"))
+                    If intDebit = -1 Then  'if info required
                         Me.lb3.Text = Server.HtmlEncode(Request.QueryString("From"))
                         Me.lb4.Text = CStr(Session("cr"))
                     Else
                         Me.lb3.Text = Server.HtmlEncode(Request.QueryString("DebFrom"))
                         Me.lb4.Text = Server.HtmlEncode(Request.QueryString("Debit"))
-                        If intC1 > 0 Then
+                        If intDebit > 0 Then
                             Me.tl4.Text = "Credit Transferred:"
                             Me.tl5.Text = "Reference No of Transfer:"
                             Me.lb5.Text = Server.HtmlEncode(Request.QueryString("Ref"))

@@ -185,7 +185,7 @@ Public Class frmSendSMSGroup
             'duedate
             Dim ctrlSched As ctrlCalendar = CType(Me.UpdatePanel6.FindControl("CtrlSched"), ctrlCalendar)
             If ctrlSched.GetDate() <> "" Then
-                Dim dt As String = ctrlSched.GetDate().ToString()
+                Dim dt As String = ctrlSched.GetDate()
                 myTime = dt + " " & lstH.SelectedValue & ":" & lstM.SelectedValue
                 sw.WriteLine("DUE:" & myTime)
             End If
@@ -353,7 +353,7 @@ Public Class frmSendSMSGroup
         Dim dtTime As String
         Dim ctrlSched As ctrlCalendar = CType(Me.UpdatePanel6.FindControl("CtrlSched"), ctrlCalendar)
         If ctrlSched.GetDate() <> Nothing Then
-            Dim dt As String = ctrlSched.GetDate().ToString()
+            Dim dt As String = ctrlSched.GetDate()
             dtTime = dt + " " & lstH.SelectedValue & ":" & lstM.SelectedValue
         End If
         Dim url As String

@@ -42,12 +42,12 @@ Partial Public Class frmSendSMSInd
         Dim myUser As UserDetails
         myUser = CType(Session("myUser"), UserDetails)
 
-        Dim cnt As Integer
+        Dim debits As Integer
 
         Try
             lblError.Text = ""
-            cnt = Tools.GetDebit(Trim(txtRec.Text))
-            txtDebits.Text = cnt
+            debits = Tools.GetDebit(Trim(txtRec.Text))
+            txtDebits.Text = debits
 
             If myUser.AllowedSMS = "-1" Then
                 UserId = myUser.Owner
@@ -59,7 +59,7 @@ Partial Public Class frmSendSMSInd
             strMsg = Replace(Trim(txtmsg.Value), vbCrLf, " ")
 
             'debit Owner
-            Me.credit = dbUserAdmin.DebitAccount(UserId, cnt, 1, res)
+            Me.credit = dbUserAdmin.DebitAccount(UserId, debits, 1, res)
 
             If res = 0 Then
                 'Update credit field
@@ -82,11 +82,11 @@ Partial Public Class frmSendSMSInd
                     End If
                 Catch
                     ' Nothing was queued or spooled: the units go back.
-                    Session("Cr") = CStr(dbUserAdmin.DebitAccount(UserId, cnt, 0, 2))
+                    Session("Cr") = CStr(dbUserAdmin.DebitAccount(UserId, debits, 0, 2))
                     Throw
                 End Try
 
-                OpenWindow(cnt)
+                OpenWindow(debits)
                 Return  'this is to get out of the calling procedure
             End If
 
@@ -120,16 +120,14 @@ Partial Public Class frmSendSMSInd
         msg = Replace(Trim(txtmsg.Value), vbCrLf, " ")
 
         Try
-            Dim FileName As String
             Dim Wr As System.IO.StreamWriter
-            FileName = filen
-            Wr = New System.IO.StreamWriter(FileName, True)
+            Wr = New System.IO.StreamWriter(filen, True)
             Wr.WriteLine("UID:" + Session("UserID"))
             'check for due.property
             Dim ctrlSched As ctrlCalendar
             ctrlSched = CType(UpdatePanel6.FindControl("CtrlSched"), ctrlCalendar)
             If ctrlSched.GetDate <> Nothing Then
-                due = ctrlSched.GetDate.ToString
+                due = ctrlSched.GetDate
                 due = due & " " & lstH.SelectedValue & ":" & lstM.SelectedValue
                 Wr.WriteLine("DUE:" & due)
             End If
@@ -148,7 +146,7 @@ Partial Public Class frmSendSMSInd
 
     Private Sub ReloadMsg()
         Try
-            Dim Ds As New DataSet
+            Dim Ds As DataSet
             Ds = xmlCmd.LoadData(Session("UserID"), Session("xsdPath"))
 
             If Ds.Tables(2).Rows.Count <> 0 Then
@@ -168,7 +166,7 @@ Partial Public Class frmSendSMSInd
     End Sub
     Private Sub ReloadNames()
         Try
-            Dim Ds As New DataSet
+            Dim Ds As DataSet
             Ds = xmlCmd.LoadData(Session("UserID"), Session("xsdPath"))
 
             Dim dView As DataView
@@ -208,8 +206,8 @@ Partial Public Class frmSendSMSInd
     Private Sub btnDeleteMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeleteMsg.Click
         Dim msgIndex As Integer
 
-        Dim strMsg As String
-        strMsg = Session("UserID")
+        Dim strUserID As String
+        strUserID = Session("UserID")
         If lstmsg.SelectedIndex = 0 Then
             Exit Sub
         Else
@@ -242,7 +240,7 @@ Partial Public Class frmSendSMSInd
         Dim ctrlSched As ctrlCalendar
         ctrlSched = CType(UpdatePanel6.FindControl("CtrlSched"), ctrlCalendar)
         If ctrlSched.GetDate <> Nothing Then
-            dt = ctrlSched.GetDate.ToString
+            dt = ctrlSched.GetDate
             dt = dt & " " & lstH.SelectedValue & ":" & lstM.SelectedValue
         End If
 

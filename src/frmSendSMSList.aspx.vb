@@ -144,7 +144,7 @@ Partial Public Class frmSendSMSList
             Dim ctrlCalendar1 As ctrlCalendar = CType(UpdatePanel6.FindControl("CtrlSched"), ctrlCalendar)
             If ctrlCalendar1.GetDate <> "" Then
 
-                Dim oDate As String = ctrlCalendar1.GetDate.ToString()
+                Dim oDate As String = ctrlCalendar1.GetDate
                 cd = oDate & " " & lstH.SelectedValue & ":" & lstM.SelectedValue
                 SW.WriteLine("DUE:" & cd)
             End If
@@ -225,10 +225,10 @@ Partial Public Class frmSendSMSList
 
     Private Sub btnDeleteMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeleteMsg.Click
         'Delete the saved message
-        Dim ls As String
+        Dim uid As String
         Dim idx As Integer
 
-        ls = Session("UserID")
+        uid = Session("UserID")
         If Me.lstmsg.SelectedIndex = 0 Then
             Exit Sub
         End If
@@ -337,7 +337,7 @@ Partial Public Class frmSendSMSList
         Dim Dt As String
         Dim ctrlCalendar1 As ctrlCalendar = CType(Me.UpdatePanel6.FindControl("CtrlSched"), ctrlCalendar)
         If ctrlCalendar1.GetDate <> Nothing Then
-            Dim oDate As String = ctrlCalendar1.GetDate.ToString()
+            Dim oDate As String = ctrlCalendar1.GetDate
             Dt = oDate & " " & lstH.SelectedValue & ":" & lstM.SelectedValue
         End If
         s = "frmRef1.aspx?"
