@@ -349,26 +349,26 @@ Partial Class PhGroups
                 .RowFilter = "grn = '" & Replace(dList1.SelectedValue, "'", "''") & "'"
             End With
             Dim nPg As Integer
-            Dim xD As Integer
+            Dim itemOnPage As Integer
             If dv.Count <= dgrid1.PageSize Then
                 nPg = 1
-                xD = dv.Count
+                itemOnPage = dv.Count
             Else
                 Dim rowCount As Integer = dv.Count
                 ' The new row is last in the view, so it sits on the last page: with PageSize 10,
-                ' 25 rows give xD 5, page 3 (index 2) and edit row 4, while 30 rows give xD 0, so
-                ' page 3 with edit row 9.
-                xD = rowCount Mod (dgrid1.PageSize)
-                If xD = 0 Then
+                ' 25 rows give itemOnPage 5, page 3 (index 2) and edit row 4, while 30 rows give
+                ' itemOnPage 0, so page 3 with edit row 9.
+                itemOnPage = rowCount Mod (dgrid1.PageSize)
+                If itemOnPage = 0 Then
                     nPg = Int(rowCount / dgrid1.PageSize)
-                    xD = dgrid1.PageSize
+                    itemOnPage = dgrid1.PageSize
                 Else
                     nPg = Int(rowCount / dgrid1.PageSize) + 1
                 End If
             End If
             dgrid1.CurrentPageIndex = nPg - 1 'Index from zero
             txt.Text = CType(dgrid1.CurrentPageIndex, String)
-            dgrid1.EditItemIndex = xD - 1
+            dgrid1.EditItemIndex = itemOnPage - 1
             Call ReloadGrid(dList1.SelectedValue, 0)
         Catch ex As Exception
             lblError.Text = ex.Message

@@ -32,13 +32,13 @@ Public Class frmDeletegroup
     End Sub
 
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
-        Dim count, i, cc1 As Integer
+        Dim count, i, lastRow As Integer
         Dim ds As DataSet = xmlCmd.LoadData(Session("UserID"), Session("xsdPath"))
         Dim found As Boolean = False
         Dim grp As String = Server.HtmlDecode(lbl1.Text)
         Try
-            cc1 = ds.Tables(0).Rows.Count - 1
-            For i = 0 To cc1
+            lastRow = ds.Tables(0).Rows.Count - 1
+            For i = 0 To lastRow
                 If ds.Tables(0).Rows(i).Item("group") = grp Then
                     ds.Tables(0).Rows(i).Delete()
                     Exit For
@@ -59,8 +59,8 @@ Public Class frmDeletegroup
                 ElseIf RBtn2.Checked Then
                     count = dv.Count - 1
                     For i = 0 To count
-                        Dim dv1 As DataRowView = dv.Item(0)
-                        dv1.Item("grn") = ""
+                        Dim rowView As DataRowView = dv.Item(0)
+                        rowView.Item("grn") = ""
                     Next
                 End If
             End If

@@ -386,8 +386,6 @@ Partial Public Class frmPhIndivid
 #End Region
 
     Protected Sub lnkFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkFile.Click
-        Dim str As String
-        str = "frmUploadInd.aspx"
-        Response.Redirect(str)
+        Response.Redirect("frmUploadInd.aspx")
     End Sub
 End Class

@@ -112,26 +112,26 @@ Public Class xmlCmd
                 fls.Tables(0).Rows.Add(xRow)
             End If
         End If
-        Dim tmpTun As String
-        Dim cell, tmp As String
-        Dim ss, i As Integer
+        Dim strLine As String
+        Dim cell, strName As String
+        Dim intComma, i As Integer
         xrd = New StreamReader(flname)
         Try
             Do
-                tmpTun = xrd.ReadLine()
-                If tmpTun Is Nothing Then
+                strLine = xrd.ReadLine()
+                If strLine Is Nothing Then
                     Exit Do
                 Else
-                    If IsNumeric(tmpTun) Then i += 1
+                    If IsNumeric(strLine) Then i += 1
                     ' Each line reads "cell,name" and is split at the first comma, so a name may
                     ' itself contain commas. Lines with no comma, or that start with one, are
                     ' skipped.
-                    ss = tmpTun.IndexOf(",")
-                    If ss > 0 Then
-                        cell = tmpTun.Substring(0,ss)
-                        tmp = tmpTun.Substring(ss + 1)
+                    intComma = strLine.IndexOf(",")
+                    If intComma > 0 Then
+                        cell = strLine.Substring(0,intComma)
+                        strName = strLine.Substring(intComma + 1)
                         xRow = fls.tables(1).NewRow()
-                        xRow("name") = tmp
+                        xRow("name") = strName
                         xRow("cell") = cell
                         ' When grname is empty, contacts are stored with an empty group and no
                         ' group row is added.
@@ -139,7 +139,7 @@ Public Class xmlCmd
                         fls.tables(1).Rows.Add(xRow)
                     End If
                 End If
-            Loop Until tmpTun Is Nothing
+            Loop Until strLine Is Nothing
         Catch ErrorObj as Exception
             Throw ErrorObj
         Finally
