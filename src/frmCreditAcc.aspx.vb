@@ -1,7 +1,7 @@
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Configuration.ConfigurationManager
-Imports dbUserAdmin
+Imports MiteDex.dbUserAdmin
 Imports System.Data.SqlClient
 Public Class frmCreditAcc
     Inherits System.Web.UI.Page

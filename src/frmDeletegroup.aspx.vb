@@ -1,7 +1,7 @@
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Configuration.ConfigurationManager
-Imports xmlCmd
+Imports MiteDex.xmlCmd
 Public Class frmDeletegroup
     Inherits System.Web.UI.Page
 
