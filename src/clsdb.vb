@@ -76,8 +76,7 @@ Public Class dbUserAdmin
             ' A caller that passes a literal for cntSMS gets a temporary copy, so this value is
             ' dropped.
             cntSMS = pmmaxallowed.Value
-            Dim cr As String = pmCredit.Value
-            Return cr
+            Return pmCredit.Value
         Catch ex As Exception
             Throw ex
         Finally
