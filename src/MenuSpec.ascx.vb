@@ -18,8 +18,8 @@ Public Class MenuSpec
 
         Me.lblLogged.Text = " " + Session("UserID")
 
-        Dim ccAccess As Integer = Session("Access")
-        If ccAccess = 4 Then
+        Dim intAccess As Integer = Session("Access")
+        If intAccess = 4 Then
             Me.Hyp12.Text = "View SMS History"
             Me.Hyp8.Visible = False
             Me.lblCredit1.Visible = False
@@ -36,7 +36,7 @@ Public Class MenuSpec
             user = Session("UserID")
         End If
 
-        If ccAccess <> 4 Then
+        If intAccess <> 4 Then
 
 
             Try
