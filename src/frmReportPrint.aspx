@@ -1,7 +1,7 @@
 <%@ Page Inherits="MiteDex.frmReportPrint" AutoEventWireup="false" %>
 <!DOCTYPE html>
 <html>
-<head><title>MiteDex - Report</title></head>
+<head><meta charset="utf-8" /><title>MiteDex - Report</title></head>
 <body>
     <form id="Form2" runat="server">
         <h3><asp:Label ID="Label2" runat="server" Text="MiteDex Report" /></h3>

@@ -48,6 +48,7 @@ Public Class SendTests
         Dim site As Site = Nothing
         Dim uid As String = NewUser(10, 5, site)
         site.Get("frmSendSMSInd.aspx")
+        Assert.Matches("(?i)<meta charset=""?utf-8", site.Html)
         site.Post(New Dictionary(Of String, String) From {{"txtRec", "0921234567"}, {"txtmsg", "hello" & vbCrLf & "now"}}, "btnSend")
         Assert.Equal(8, Units(uid))
         Assert.Equal({"txt" & vbLf & "SUB:0921234567,SRC6," & uid & ",hello now;"}, Queued(uid))
